@@ -252,7 +252,7 @@ Public Class ClsAutoUpdate
                         If iIndex = aFiles.Length - 1 Then
                             ocVersion.iLastPkt = 1
                         End If
-                        Dim sFileName As String = aFiles(iIndex).Substring(aFiles(iIndex).LastIndexOf("\") + 1)
+                        Dim sFileName As String = System.IO.Path.GetFileName(aFiles(iIndex))
                         Dim indexNo As Integer = iIndex Mod 10
                         ocVersion.ClientVersion(indexNo).FileName = sFileName
                         Dim ofBuildNo As System.Diagnostics.FileVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(aFiles(iIndex))

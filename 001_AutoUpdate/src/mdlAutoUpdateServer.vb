@@ -17,7 +17,7 @@ Public Module mdlAutoUpdateServer
                 If aFiles.Length > 0 Then
                     Dim alFilename As New SortedList
                     For iIndex As Integer = 0 To aFiles.Length - 1
-                        Dim sFileName As String = aFiles(iIndex).Substring(aFiles(iIndex).LastIndexOf("\") + 1)
+                        Dim sFileName As String = System.IO.Path.GetFileName(aFiles(iIndex))
                         Dim alData As New ArrayList
                         alData.Add(System.Diagnostics.FileVersionInfo.GetVersionInfo(aFiles(iIndex)).FileVersion)
                         alData.Add(IO.File.GetLastWriteTime(aFiles(iIndex)))

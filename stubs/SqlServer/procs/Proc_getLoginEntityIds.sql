@@ -1,0 +1,2 @@
+-- Stand-in procedure: login -> entity (column 0 LoginId, column 1 EntityID).
+SELECT loginId AS LoginId, EntityID FROM loginmaster ORDER BY loginId;

@@ -25,7 +25,7 @@ Partial Public Class clsFormSettings
     Private m_WS As System.Windows.Forms.FormWindowState
 
     Private m_bFromCode As Boolean
-    Private m_bSizeIsEmpty As Boolean
+    Private m_bSizeIsEmpty As Boolean = True
 
     ''' <summary>
     ''' the name of the form, passed in the constructor.
@@ -36,10 +36,13 @@ Partial Public Class clsFormSettings
     ''' <value></value>
     ''' <returns>the form name</returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property FormName() As String
+    Public Property FormName() As String
         Get
             Return m_sFormName
         End Get
+        Set(ByVal value As String)
+            m_sFormName = value
+        End Set
     End Property
     ''' <summary>
     ''' the forms bound rectangle, location and size
@@ -192,7 +195,7 @@ Partial Public Class clsFormSettings
             Else
                 MyBase.OnMove(sender, e)
                 If ParentForm.WindowState = FormWindowState.Normal Then
-                    Me.Location = m_LTWH.Location
+                    Me.Location = ParentForm.Location
                 End If
             End If
         Catch Ex As Exception

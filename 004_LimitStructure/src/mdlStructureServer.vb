@@ -58,12 +58,15 @@ Public Module mdlStructureServer
         Approved = 2
         PartlyApproved = 3
         Rejected = 4
+        Created = 5 ' marks the client's detail rows under a request in the HO grid
     End Enum
 
     Public Enum eRequestBasis As Int32
         Intraday = 0
         Delivery = 1
         Basis_of_Bank_Cheque = 2
+        Addhoc = 3 ' HO's own ADD of an ad hoc limit
+        Normal = 4 ' HO's own UPDATE of the limit
     End Enum
     Public Enum eClientType As Int16
         Normal = 0

@@ -11,7 +11,7 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' Lists limit requests in m_dt and sends approve, partly-approve and reject decisions with
-''' MessageCodes.HO2SOUpdateLimitReq. The public Update methods apply changes pushed in while the
+''' MessageCodes.UpdateStatusByHo. The public Update methods apply changes pushed in while the
 ''' form is open.
 ''' </summary>
 Public Class FrmTBGrid
@@ -441,7 +441,7 @@ Public Class FrmTBGrid
                     ' On success nothing changes locally; the row's Status changes only when
                     ' UpdateApprovalLimit is called. On failure, the Status cell of the current
                     ' grid row (not necessarily row i) and the Status editor are set to Pending.
-                    If SendData2Server(Struct2Bytes(stUpdate), MessageCodes.HO2SOUpdateLimitReq) Then
+                    If SendData2Server(Struct2Bytes(stUpdate), MessageCodes.UpdateStatusByHo) Then
                         ctbtest.Focus()
                     Else
                         ctbtest(ctbtest.Row, "Status") = eStatus.Pending.ToString
@@ -514,7 +514,7 @@ Public Class FrmTBGrid
                     stUpdate.status = eStatus.PartlyApproved
                     stUpdate.GroupID = GroupID
                     stUpdate.CustomerType = g_ClientType
-                    If SendData2Server(Struct2Bytes(stUpdate), MessageCodes.HO2SOUpdateLimitReq) Then
+                    If SendData2Server(Struct2Bytes(stUpdate), MessageCodes.UpdateStatusByHo) Then
                         ctbtest.Focus()
                     Else
                         ctbtest(ctbtest.Row, "Status") = eStatus.Pending.ToString
@@ -577,7 +577,7 @@ Public Class FrmTBGrid
                     stUpdate.status = eStatus.Rejected
                     stUpdate.GroupID = GroupID
                     stUpdate.CustomerType = g_ClientType
-                    If SendData2Server(Struct2Bytes(stUpdate), MessageCodes.HO2SOUpdateLimitReq) Then
+                    If SendData2Server(Struct2Bytes(stUpdate), MessageCodes.UpdateStatusByHo) Then
                         ctbtest.Focus()
                     Else
                         ctbtest(ctbtest.Row, "Status") = eStatus.Pending.ToString
@@ -710,7 +710,7 @@ Public Class FrmTBGrid
                     Dim stReq As New ViewChqImageReq()
                     stReq.DocketNo = iReqID
                     g_objMDIMain.ShowActivity("Request For View Cheque Image")
-                    If Not SendData2Server(Struct2Bytes(stReq), MessageCodes.HO2SOViewChqImgReq) Then
+                    If Not SendData2Server(Struct2Bytes(stReq), MessageCodes.ImageView) Then
                         MsgBox("Error in sending View Cheque Image  Request")
                     End If
                 Else
@@ -845,7 +845,7 @@ Public Class FrmTBGrid
                         stUpdate.status = eStatus.Approved
                         stUpdate.GroupID = GroupID
                         stUpdate.CustomerType = g_ClientType
-                        If SendData2Server(Struct2Bytes(stUpdate), MessageCodes.HO2SOUpdateLimitReq) Then
+                        If SendData2Server(Struct2Bytes(stUpdate), MessageCodes.UpdateStatusByHo) Then
                             ctbtest.Focus()
                         Else
                             ctbtest(ctbtest.Row, "Status") = eStatus.Pending.ToString
@@ -899,7 +899,7 @@ Public Class FrmTBGrid
                         stUpdate.status = eStatus.PartlyApproved
                         stUpdate.GroupID = GroupID
                         stUpdate.CustomerType = g_ClientType
-                        If SendData2Server(Struct2Bytes(stUpdate), MessageCodes.HO2SOUpdateLimitReq) Then
+                        If SendData2Server(Struct2Bytes(stUpdate), MessageCodes.UpdateStatusByHo) Then
                             ctbtest.Focus()
                         Else
                             ctbtest(ctbtest.Row, "Status") = eStatus.Pending.ToString
@@ -950,7 +950,7 @@ Public Class FrmTBGrid
                         stUpdate.status = eStatus.Rejected
                         stUpdate.GroupID = GroupID
                         stUpdate.CustomerType = g_ClientType
-                        If SendData2Server(Struct2Bytes(stUpdate), MessageCodes.HO2SOUpdateLimitReq) Then
+                        If SendData2Server(Struct2Bytes(stUpdate), MessageCodes.UpdateStatusByHo) Then
                             ctbtest.Focus()
                         Else
                             ctbtest(ctbtest.Row, "Status") = eStatus.Pending.ToString

@@ -35,7 +35,7 @@ Public Class frmChangePassword
         Try
             If IsPasswordValid() = True Then
                 ' Send Request To the server
-                mdlRequests.SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(New LimitStructure.mdlStructureServer.ChangePasswordRequest With {.LoginID = mdlCommon.gblVar.UserID.Trim(), .OldPassword = ClassLibrary.mdlCommon.GetMD5Hash(xtbOldPwd.Text.Trim()), .NewPassword = ClassLibrary.mdlCommon.GetMD5Hash(xtbNewPwd.Text.Trim())}), LimitStructure.mdlStructureServer.MessageCodes.ChangePassword_Req)
+                mdlRequests.SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(New LimitStructure.mdlStructureServer.ChangePasswordRequest With {.LoginID = mdlCommon.gblVar.UserID.Trim(), .OldPassword = ClassLibrary.mdlCommon.GetMD5Hash(xtbOldPwd.Text.Trim()), .NewPassword = ClassLibrary.mdlCommon.GetMD5Hash(xtbNewPwd.Text.Trim())}), LimitStructure.mdlStructureServer.MessageCodes.PwdChangeRequest)
             End If
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)

@@ -439,7 +439,7 @@ Partial Public Class frmClientLogin
                         g_objfrmDownLoad.Show()
                         ' The payload is empty; the request is identified by its message code
                         ' alone.
-                        If Not SendData2Server(New Byte() {}, LimitStructure.mdlStructureServer.MessageCodes.FileDownloader) Then
+                        If Not SendData2Server(New Byte() {}, LimitStructure.mdlStructureServer.MessageCodes.ClientVersionReq) Then
                             MsgBox("Failed to send request to server")
                         End If
                     Else

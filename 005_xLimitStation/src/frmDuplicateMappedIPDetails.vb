@@ -85,7 +85,7 @@ Public Class frmDuplicateMappedIPDetails
 
             ' The request carries an empty payload. The title and wait cursor are set even when
             ' sending fails.
-            If Not SendData2Server(New Byte() {}, LimitStructure.mdlStructureServer.MessageCodes.RequestMapped_BrIP) Then
+            If Not SendData2Server(New Byte() {}, LimitStructure.mdlStructureServer.MessageCodes.ClientCodeManagerMismatch) Then
                 MsgBox("Error In Sending Request To Server")
             End If
             UpdateTitleStartRequest()

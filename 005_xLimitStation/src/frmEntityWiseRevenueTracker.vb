@@ -172,7 +172,7 @@ Public Class frmEntityWiseRevenueTracker
                     oReq.DesignationCode = CInt(CType(cmbDesignation.SelectedItem, ClassLibrary.clsValDescPair).Value)
                     If ISdateValid() Then
                         UpdateTitleStartRequest()
-                        If Not SendData2Server(Struct2Bytes(oReq), MessageCodes.DateWiseBrokRTEntityWise) Then
+                        If Not SendData2Server(Struct2Bytes(oReq), MessageCodes.BrokGridDataEntityWise) Then
                             MsgBox("Error In Sending Data")
                         End If
                     Else
@@ -189,7 +189,7 @@ Public Class frmEntityWiseRevenueTracker
                         ' the new title.
                         Title = "Date Wise Revenue Tracker For " & xtbSearch.Text.Trim
                         UpdateTitleStartRequest()
-                        If Not SendData2Server(Struct2Bytes(oReq), MessageCodes.DateWiseBrokRTDateWise) Then
+                        If Not SendData2Server(Struct2Bytes(oReq), MessageCodes.BrokGridDataDateWise) Then
                             MsgBox("Error In Sending Data")
                         End If
                     Else

@@ -152,7 +152,7 @@ Public Class frmIndLimitReq
                     gr.Style = .Styles("Approved")
 
                 End If
-                If stReqLimit.Status.ToString = eStatus.PartiallyApproved.ToString() Then
+                If stReqLimit.Status.ToString = eStatus.PartlyApproved.ToString() Then
                     gr.Style = .Styles("PartlyApproved")
                 End If
                 If stReqLimit.Status.ToString = eStatus.Rejected.ToString() Then
@@ -218,7 +218,7 @@ Public Class frmIndLimitReq
                     gr.Style = .Styles("Approved")
 
                 End If
-                If stReqLimit.status.ToString = eStatus.PartiallyApproved.ToString() Then
+                If stReqLimit.status.ToString = eStatus.PartlyApproved.ToString() Then
                     gr.Style = .Styles("PartlyApproved")
                 End If
                 If stReqLimit.status.ToString = eStatus.Rejected.ToString() Then

@@ -122,9 +122,9 @@ Public Class frmLimitHistory
                 olData.iHisToryDate = D2N(CDate(cmbHistoryDates.Text))
             End If
             Dim bData() As Byte
-            Dim oReqNo As MessageCodes = MessageCodes.GetLoginIdWiseHistory
+            Dim oReqNo As MessageCodes = MessageCodes.GetHisToricalData
             ' HistoryBP uses its own message code. Every other type uses the plain one.
-            If m_RepType = eRepTypeHistory.HistoryBP Then oReqNo = MessageCodes.GetLoginIdWiseHistoryBP
+            If m_RepType = eRepTypeHistory.HistoryBP Then oReqNo = MessageCodes.GetHisToricalDataBP
             bData = LimitStructure.mdlCommon.Struct2Bytes(olData)
             If SendData2Server(bData, oReqNo) = False Then
                 MsgBox("Error In Sending Request To Server")
@@ -144,8 +144,8 @@ Public Class frmLimitHistory
                 MsgBox("Please select a Date ")
                 Exit Sub
             End If
-            Dim oReqNo As MessageCodes = MessageCodes.GetClientWiseHistory
-            If m_RepType = eRepTypeHistory.HistoryBP Then oReqNo = MessageCodes.GetClientWiseHistoryBP
+            Dim oReqNo As MessageCodes = MessageCodes.GetLimitHistoryDateWiseCCode
+            If m_RepType = eRepTypeHistory.HistoryBP Then oReqNo = MessageCodes.GetLimitHistoryDateWiseCCodeBP
             olData.iHisToryDate = D2N(CDate(cmbHistoryDates.Text))
             Dim bData() As Byte = LimitStructure.mdlCommon.Struct2Bytes(olData)
             If SendData2Server(bData, oReqNo) = False Then
@@ -170,7 +170,7 @@ Public Class frmLimitHistory
             ' Dates are kept in the shared g_alHistoryDate, so the server is asked only while that
             ' list is empty. Otherwise the combo is filled from what is already held.
             If g_alHistoryDate.Count = 0 Then
-                Dim oReqNo As MessageCodes = MessageCodes.GetHistoryDates
+                Dim oReqNo As MessageCodes = MessageCodes.GetLimitHistoryDate
                 If SendData2Server(New Byte() {}, oReqNo) = False Then
                     MsgBox("Error In Sending Request To Server")
                 End If

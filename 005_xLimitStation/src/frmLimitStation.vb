@@ -152,7 +152,7 @@ Partial Public Class frmLimitStation
             ' This relies on CreateCmbMode adding the items in eRequestBasis order.
             stLimt.RequestMode = CType(Me.cmbMode.SelectedIndex, eRequestBasis)
             stLimt.CustomerType = g_ClientType
-            If Me.cmbMode.SelectedIndex = CInt(eRequestBasis.Bank_Transfer) Then
+            If Me.cmbMode.SelectedIndex = CInt(eRequestBasis.Basis_of_Bank_Cheque) Then
                 stLimt.BankCode = cmbBankName.SelectedText
                 stLimt.ChequeNo = xtbChequeNo.Text.Trim
                 stLimt.ChqDate = dtpForBankCheque.Value
@@ -172,7 +172,7 @@ Partial Public Class frmLimitStation
                 stLimt.ReqLimit.MarginValue = Conv2Sng(Me.lblMarginAmt.Text.Trim)
                 ' BPT fills CashBuy only for bank transfers, so its approval check above uses the
                 ' M2M and option figures instead. JMF and SHI always fill CashBuy.
-                If stLimt.RequestMode = eRequestBasis.Bank_Transfer Then
+                If stLimt.RequestMode = eRequestBasis.Basis_of_Bank_Cheque Then
                     stLimt.ReqLimit.CashBuy = Conv2Sng(Me.xtbLimitAmount.Text.Trim)
                 End If
             ElseIf Me.radEquity.Checked = True Then
@@ -182,7 +182,7 @@ Partial Public Class frmLimitStation
                 stLimt.ReqLimit.FNOExposure = Conv2Sng(Me.XtbExpo.Text.Trim)
                 stLimt.ReqLimit.MarginCash = Conv2Sng(Me.xtbEquity.Text.Trim)
                 stLimt.ReqLimit.MarginValue = Conv2Sng(Me.lblMarginAmt.Text.Trim)
-                If stLimt.RequestMode = eRequestBasis.Bank_Transfer Then
+                If stLimt.RequestMode = eRequestBasis.Basis_of_Bank_Cheque Then
                     stLimt.ReqLimit.CashBuy = Conv2Sng(Me.xtbLimitAmount.Text.Trim)
                 End If
             ElseIf Me.radOptions.Checked = True Then
@@ -195,14 +195,14 @@ Partial Public Class frmLimitStation
                 ' 40000 = 140000.
                 stLimt.ReqLimit.FNOExposure = Conv2Sng(Me.xtbLimitAmount.Text.Trim) + Conv2Sng(Me.XtbExpo.Text.Trim)
                 stLimt.ReqLimit.MarginValue = Conv2Sng(Me.lblMarginAmt.Text.Trim)
-                If stLimt.RequestMode = eRequestBasis.Bank_Transfer Then
+                If stLimt.RequestMode = eRequestBasis.Basis_of_Bank_Cheque Then
                     stLimt.ReqLimit.CashBuy = Conv2Sng(Me.xtbLimitAmount.Text.Trim)
                 End If
             End If
 
 
             stLimt.BranchRemarks = xtbBranchRemarks.Text.Trim
-            stLimt.Status = eStatus.eReqNew
+            stLimt.Status = eStatus.Pending
             stLimt.RequestedBy = gblVar.UserID
             stLimt.GroupID = g_objLimitReqs.GetGroupID(stLimt.ClientCode)
 
@@ -216,7 +216,7 @@ Partial Public Class frmLimitStation
                 ' A return of -1 counts as below limit, and the request goes out already approved
                 ' by the current user.
                 If loginIDwiseExistinglimit = -1 Then
-                    stLimt.LimitReqType = eLimitReqType.eBelowLimit
+                    stLimt.LimitReqType = eLimitReqType.DirectUpdate
                     stLimt.ApprovedBy = gblVar.UserID.Trim
                 Else
 
@@ -238,7 +238,7 @@ Partial Public Class frmLimitStation
                     If Act Then
                         stLimt.LimitReqType = 0
                     Else
-                        stLimt.LimitReqType = eLimitReqType.eBelowLimit
+                        stLimt.LimitReqType = eLimitReqType.DirectUpdate
                         stLimt.ApprovedBy = gblVar.UserID.Trim
                     End If
                 End If
@@ -284,7 +284,7 @@ Partial Public Class frmLimitStation
             stLimt.ClientReqID = g_objLimitReqs.GetNewReqID(stLimt.ClientCode)
             stLimt.RequestMode = CType(Me.cmbMode.SelectedIndex, eRequestBasis)
             stLimt.CustomerType = g_ClientType
-            If Me.cmbMode.SelectedIndex = CInt(eRequestBasis.Bank_Transfer) Then
+            If Me.cmbMode.SelectedIndex = CInt(eRequestBasis.Basis_of_Bank_Cheque) Then
                 stLimt.BankCode = cmbBankName.SelectedText
                 stLimt.ChequeNo = xtbChequeNo.Text.Trim
                 stLimt.ChqDate = dtpForBankCheque.Value
@@ -316,7 +316,7 @@ Partial Public Class frmLimitStation
                 stLimt.ReqLimit.CashBuy = Conv2Sng(Me.xtbLimitAmount.Text.Trim)
             End If
             stLimt.BranchRemarks = xtbBranchRemarks.Text.Trim
-            stLimt.Status = eStatus.eReqNew
+            stLimt.Status = eStatus.Pending
             stLimt.RequestedBy = gblVar.UserID
             stLimt.GroupID = g_objLimitReqs.GetGroupID(stLimt.ClientCode)
 
@@ -327,12 +327,12 @@ Partial Public Class frmLimitStation
                 loginIDwiseExistinglimit = GetLoginIDWiseLimitUpdatedAmt()
 
                 If loginIDwiseExistinglimit = -1 Then
-                    stLimt.LimitReqType = eLimitReqType.eBelowLimit
+                    stLimt.LimitReqType = eLimitReqType.DirectUpdate
                     stLimt.ApprovedBy = gblVar.UserID.Trim
                 ElseIf loginIDwiseExistinglimit < stLimt.ReqLimit.CashBuy Then
                     stLimt.LimitReqType = 0
                 Else
-                    stLimt.LimitReqType = eLimitReqType.eBelowLimit
+                    stLimt.LimitReqType = eLimitReqType.DirectUpdate
                     stLimt.ApprovedBy = gblVar.UserID.Trim
                 End If
             End If
@@ -371,7 +371,7 @@ Partial Public Class frmLimitStation
             stLimt.ClientReqID = g_objLimitReqs.GetNewReqID(stLimt.ClientCode)
             stLimt.RequestMode = CType(Me.cmbMode.SelectedIndex, eRequestBasis)
             stLimt.CustomerType = g_ClientType
-            If Me.cmbMode.SelectedIndex = CInt(eRequestBasis.Bank_Transfer) Then
+            If Me.cmbMode.SelectedIndex = CInt(eRequestBasis.Basis_of_Bank_Cheque) Then
                 stLimt.BankCode = cmbBankName.SelectedText
                 stLimt.ChequeNo = xtbChequeNo.Text.Trim
                 stLimt.ChqDate = dtpForBankCheque.Value
@@ -403,7 +403,7 @@ Partial Public Class frmLimitStation
                 stLimt.ReqLimit.CashBuy = Conv2Sng(Me.xtbLimitAmount.Text.Trim)
             End If
             stLimt.BranchRemarks = xtbBranchRemarks.Text.Trim
-            stLimt.Status = eStatus.eReqNew
+            stLimt.Status = eStatus.Pending
             stLimt.RequestedBy = gblVar.UserID
             stLimt.GroupID = g_objLimitReqs.GetGroupID(stLimt.ClientCode)
 
@@ -414,12 +414,12 @@ Partial Public Class frmLimitStation
                 loginIDwiseExistinglimit = GetLoginIDWiseLimitUpdatedAmt()
 
                 If loginIDwiseExistinglimit = -1 Then
-                    stLimt.LimitReqType = eLimitReqType.eBelowLimit
+                    stLimt.LimitReqType = eLimitReqType.DirectUpdate
                     stLimt.ApprovedBy = gblVar.UserID.Trim
                 ElseIf loginIDwiseExistinglimit < stLimt.ReqLimit.CashBuy Then
                     stLimt.LimitReqType = 0
                 Else
-                    stLimt.LimitReqType = eLimitReqType.eBelowLimit
+                    stLimt.LimitReqType = eLimitReqType.DirectUpdate
                     stLimt.ApprovedBy = gblVar.UserID.Trim
                 End If
             End If
@@ -503,7 +503,7 @@ Partial Public Class frmLimitStation
 
     Private Sub cmbMode_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbMode.SelectedIndexChanged
         Try
-            Dim Val As Boolean = (Me.cmbMode.SelectedIndex = eRequestBasis.Bank_Transfer)
+            Dim Val As Boolean = (Me.cmbMode.SelectedIndex = eRequestBasis.Basis_of_Bank_Cheque)
             Me.lblBankName.Enabled = Val
             Me.lblChequeNo.Enabled = Val
             Me.dtpForBankCheque.Enabled = Val
@@ -787,11 +787,11 @@ Partial Public Class frmLimitStation
 
     Private Sub CreateCmbMode()
         Try
-            Me.cmbMode.Items.Add(eRequestBasis.Capital_Adequacy.ToString)
-            Me.cmbMode.Items.Add(eRequestBasis.Cash_Deposit.ToString)
+            Me.cmbMode.Items.Add(eRequestBasis.Intraday.ToString)
+            Me.cmbMode.Items.Add(eRequestBasis.Delivery.ToString)
             ' The shown text becomes "Bank Transfer", so this item must be picked by index, not by
             ' enum name.
-            Me.cmbMode.Items.Add(eRequestBasis.Bank_Transfer.ToString.Replace("_", " "))
+            Me.cmbMode.Items.Add(eRequestBasis.Basis_of_Bank_Cheque.ToString.Replace("_", " "))
             Me.cmbMode.SelectedIndex = 0
         Catch exp As Exception
             ErrorLog(exp)
@@ -838,7 +838,7 @@ Partial Public Class frmLimitStation
             End If
 
 
-            If Me.cmbMode.SelectedIndex = eRequestBasis.Bank_Transfer Then
+            If Me.cmbMode.SelectedIndex = eRequestBasis.Basis_of_Bank_Cheque Then
                 If Me.cmbMode.SelectedIndex <> -1 Then
                     If Me.xtbChequeNo.Text.Trim.Length > 0 Then
                         ' DateDiff by month counts calendar month boundaries, not elapsed time. A
@@ -959,7 +959,7 @@ Partial Public Class frmLimitStation
 
         Try
             gr.Style = Me.cfgParams.Styles("MorningLimit")
-            gr("Status") = eStatus.eInitLimit.ToString
+            gr("Status") = eStatus.MorningLimit.ToString
             gr("CashBuy") = stInitLimit.InitLimit.CashBuy
             gr("CashSell") = stInitLimit.InitLimit.CashSell
             gr("ReqAmount") = stInitLimit.InitLimit.M2MLimitCash
@@ -988,13 +988,13 @@ Partial Public Class frmLimitStation
 
         Try
             ' Styles are chosen by comparing status names.
-            If stReqLimit.Status.ToString = eStatus.eReqAppRejByBranch.ToString Then
+            If stReqLimit.Status.ToString = eStatus.Approved.ToString Then
                 gr.Style = Me.cfgParams.Styles("Approved")
             End If
-            If stReqLimit.Status.ToString = eStatus.eReqPartiallyApprovedByBranch.ToString Then
+            If stReqLimit.Status.ToString = eStatus.PartlyApproved.ToString Then
                 gr.Style = Me.cfgParams.Styles("PartlyApproved")
             End If
-            If stReqLimit.Status.ToString = eStatus.eReqRejectedByBranch.ToString Then
+            If stReqLimit.Status.ToString = eStatus.Rejected.ToString Then
                 gr.Style = Me.cfgParams.Styles("Rejected")
             End If
 
@@ -1055,13 +1055,13 @@ Partial Public Class frmLimitStation
     Private Sub PopulateParamGrid1(ByVal stReqLimit As ReqLimitData, ByVal gr As C1.Win.C1FlexGrid.Row)
 
         Try
-            If stReqLimit.Status.ToString = eStatus.eReqAppRejByBranch.ToString Then
+            If stReqLimit.Status.ToString = eStatus.Approved.ToString Then
                 gr.Style = Me.cfgParams.Styles("Approved")
             End If
-            If stReqLimit.Status.ToString = eStatus.eReqPartiallyApprovedByBranch.ToString Then
+            If stReqLimit.Status.ToString = eStatus.PartlyApproved.ToString Then
                 gr.Style = Me.cfgParams.Styles("PartlyApproved")
             End If
-            If stReqLimit.Status.ToString = eStatus.eReqRejectedByBranch.ToString Then
+            If stReqLimit.Status.ToString = eStatus.Rejected.ToString Then
                 gr.Style = Me.cfgParams.Styles("Rejected")
             End If
 
@@ -1213,7 +1213,7 @@ Partial Public Class frmLimitStation
             Else
                 ' Matching is by item text. This works because Cash_Deposit is added unchanged;
                 ' only Bank_Transfer has its underscore replaced.
-                Me.cmbMode.SelectedItem = eRequestBasis.Cash_Deposit.ToString
+                Me.cmbMode.SelectedItem = eRequestBasis.Delivery.ToString
             End If
         Catch exp As Exception
             ErrorLog(exp)
@@ -1261,13 +1261,13 @@ Partial Public Class frmLimitStation
 
                 ' Applied only when the row is in the grid and belongs to the client shown.
                 If ReqRow <> -1 AndAlso sCurrClassRow = sReq Then
-                    If CType(stLimitReq.status, LimitStructure.mdlStructureServer.eStatus).ToString = LimitStructure.mdlStructureServer.eStatus.eReqAppRejByBranch.ToString Then
+                    If CType(stLimitReq.status, LimitStructure.mdlStructureServer.eStatus).ToString = LimitStructure.mdlStructureServer.eStatus.Approved.ToString Then
                         Me.cfgParams.Rows(ReqRow).Style = Me.cfgParams.Styles("Approved")
                     End If
-                    If CType(stLimitReq.status, LimitStructure.mdlStructureServer.eStatus).ToString = LimitStructure.mdlStructureServer.eStatus.eReqPartiallyApprovedByBranch.ToString Then
+                    If CType(stLimitReq.status, LimitStructure.mdlStructureServer.eStatus).ToString = LimitStructure.mdlStructureServer.eStatus.PartlyApproved.ToString Then
                         Me.cfgParams.Rows(ReqRow).Style = Me.cfgParams.Styles("PartlyApproved")
                     End If
-                    If CType(stLimitReq.status, LimitStructure.mdlStructureServer.eStatus).ToString = LimitStructure.mdlStructureServer.eStatus.eReqRejectedByBranch.ToString Then
+                    If CType(stLimitReq.status, LimitStructure.mdlStructureServer.eStatus).ToString = LimitStructure.mdlStructureServer.eStatus.Rejected.ToString Then
                         Me.cfgParams.Rows(ReqRow).Style = Me.cfgParams.Styles("Rejected")
                     End If
 

@@ -171,7 +171,7 @@ Public Class frmLimitStationForHo
                             Dim stViewChqreq As New mdlStructureServer.ViewChqImageReq
                             stViewChqreq.DocketNo = CInt(row(cREQID))
                             g_objMDIMain.ShowActivity("Request For View Cheque Image")
-                            If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(stViewChqreq), MessageCodes.MCViewChqImageRequest) = False Then
+                            If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(stViewChqreq), MessageCodes.ImageView) = False Then
                                 MsgBox("Error in sending View Cheque Image  Request")
                                 Exit Sub
                             End If
@@ -774,7 +774,7 @@ Public Class frmLimitStationForHo
                                 ' After a good send the status is not Pending, so the row locks. A
                                 ' failed send resets it to Pending so it can be submitted again.
                                 ' The row colour changes only in UpdateApprovalLimit.
-                                If SendData2Server(Struct2Bytes(ReturnBytes8Server), MessageCodes.MCUpdateStatusHO) Then
+                                If SendData2Server(Struct2Bytes(ReturnBytes8Server), MessageCodes.UpdateStatusByHo) Then
                                     row.AllowEditing = (row.Item(cSTATUS).ToString = eStatus.Pending.ToString)
                                 Else
                                     row.Item(cSTATUS) = eStatus.Pending.ToString
@@ -819,7 +819,7 @@ Public Class frmLimitStationForHo
                                 ReturnBytes8Server.AppLimit.FNOOption = Conv2Sng(row.Item(cAPPFNOOPTION))
                                 ReturnBytes8Server.ApproveBy = gblVar.UserID.ToString()
                                 ReturnBytes8Server.GroupID = strGroupID
-                                If SendData2Server(Struct2Bytes(ReturnBytes8Server), MessageCodes.MCUpdateStatusHO) Then
+                                If SendData2Server(Struct2Bytes(ReturnBytes8Server), MessageCodes.UpdateStatusByHo) Then
                                     row.AllowEditing = (row.Item(cSTATUS).ToString = eStatus.Pending.ToString)
                                 Else
                                     row.Item(cSTATUS) = eStatus.Pending.ToString
@@ -866,7 +866,7 @@ Public Class frmLimitStationForHo
                                 ReturnBytes8Server.ApproveBy = gblVar.UserID.ToString()
                                 ReturnBytes8Server.GroupID = strGroupID
 
-                                If SendData2Server(Struct2Bytes(ReturnBytes8Server), MessageCodes.MCUpdateStatusHO) Then
+                                If SendData2Server(Struct2Bytes(ReturnBytes8Server), MessageCodes.UpdateStatusByHo) Then
                                     row.AllowEditing = (row.Item(cSTATUS).ToString = eStatus.Pending.ToString)
                                 Else
                                     row.Item(cSTATUS) = eStatus.Pending.ToString

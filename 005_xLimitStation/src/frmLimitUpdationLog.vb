@@ -65,7 +65,7 @@ Public Class frmLimitUpdationLog
 
     Public Sub AfterFormLoad()
         Try
-            If SendData2Server(New Byte() {}, MessageCodes.REQ_LIMITAMT_UPDATION_LOG) = False Then
+            If SendData2Server(New Byte() {}, MessageCodes.LimitUpdationLog) = False Then
                 MsgBox("Error In Sending Request To Server")
             End If
             UpdateTitleStartRequest()

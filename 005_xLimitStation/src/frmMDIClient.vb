@@ -979,10 +979,10 @@ tryMachID:  If gblVar.ObtainingMachID Then GoTo tryMachID
     End Sub
     Private Function GetConnType() As LimitStructure.mdlStructureServer.eConnType
         Try
-            If gblVar.ConnType = mdlStructureServer.eConnType.Local Then
-                Return mdlStructureServer.eConnType.Local
-            ElseIf gblVar.ConnType = mdlStructureServer.eConnType.Public Then
-                Return mdlStructureServer.eConnType.Public
+            If gblVar.ConnType = mdlStructureServer.eConnType.LAN Then
+                Return mdlStructureServer.eConnType.LAN
+            ElseIf gblVar.ConnType = mdlStructureServer.eConnType.Internet Then
+                Return mdlStructureServer.eConnType.Internet
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -1024,7 +1024,7 @@ tryMachID:  If gblVar.ObtainingMachID Then GoTo tryMachID
     ''' Any connection type other than Public uses the local server address.
     ''' </summary>
     Private Function GetServerIP() As String
-        If gblVar.ConnType = mdlStructureServer.eConnType.Public Then
+        If gblVar.ConnType = mdlStructureServer.eConnType.Internet Then
             Return gblVar.ServerPublicIP
         Else
             Return gblVar.ServerLocalIP

@@ -280,14 +280,14 @@ Public Class frmSalesMisReport
                                 ' drill-down can push them onto the Back history.
                                 m_PrevEntityID = objBrokGridDataReq.Lineage.Trim
                                 m_PrevEth = objBrokGridDataReq.Eth
-                                If (Not SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objBrokGridDataReq), LimitStructure.mdlStructureServer.MessageCodes._14047)) Then
+                                If (Not SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objBrokGridDataReq), LimitStructure.mdlStructureServer.MessageCodes.BrokGridData)) Then
                                     MsgBox("Error In Sending Data")
                                 End If
                             Case eMisReportType.RMPerf
                                 UpdateTitleStartRequest()
                                 m_PrevEntityID = objBrokGridDataReq.Lineage.Trim
                                 m_PrevEth = objBrokGridDataReq.Eth
-                                If (Not SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objBrokGridDataReq), LimitStructure.mdlStructureServer.MessageCodes._14053)) Then
+                                If (Not SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objBrokGridDataReq), LimitStructure.mdlStructureServer.MessageCodes.RMPerf)) Then
                                     MsgBox("Error In Sending Data")
                                 End If
 
@@ -301,7 +301,7 @@ Public Class frmSalesMisReport
                                     m_PrevEntityID = objBrokGridDataReq.Lineage.Trim
                                     m_PrevEth = objBrokGridDataReq.Eth
                                     objBrokGridDataReq.Exch = cmbExch.SelectedItem.ToString.Trim
-                                    If (Not SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objBrokGridDataReq), LimitStructure.mdlStructureServer.MessageCodes._14051)) Then
+                                    If (Not SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objBrokGridDataReq), LimitStructure.mdlStructureServer.MessageCodes.BrokGridExchWiseData)) Then
                                         MsgBox("Error In Sending Data")
                                     End If
                                 Else
@@ -332,7 +332,7 @@ Public Class frmSalesMisReport
         Try
             Dim objBrokGridDataReq As New LimitStructure.mdlStructureSalesMis.BrokGridDataReq
 
-            If (Not (SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objBrokGridDataReq), LimitStructure.mdlStructureServer.MessageCodes._14052))) Then
+            If (Not (SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objBrokGridDataReq), LimitStructure.mdlStructureServer.MessageCodes.GetExchange))) Then
                 MsgBox("Error In Sending Request To Server")
             End If
 
@@ -575,7 +575,7 @@ Public Class frmSalesMisReport
             ' the tree is then built by PopulateEntityID when the reply arrives.
             If g_htParentChild.Count = 0 Then
                 UpdateTitleStartRequest()
-                If (Not SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objBrokGridDataReq), LimitStructure.mdlStructureServer.MessageCodes._14046)) Then
+                If (Not SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objBrokGridDataReq), LimitStructure.mdlStructureServer.MessageCodes.GetEntityIds)) Then
                     MsgBox("Error In Sending Request To Server")
                 End If
 

@@ -66,7 +66,7 @@ Public Class frmSplashScreen
 
                 g_objclient.PerformDnld = False
 
-                If g_objclient.Connect(gblVar.LocalIP, gblVar.Port, True, False, True, True) = False Then
+                If g_objclient.Connect(gblVar.ServerLocalIP, gblVar.Port, True, False, True, True) = False Then
                     MsgBox("Failed to connect to Limit Server")
                 Else
                     SendData2Server(New Byte() {}, 14038)

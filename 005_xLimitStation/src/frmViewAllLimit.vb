@@ -96,7 +96,7 @@ Public Class frmViewAllLimit
                     objViewCHImageReq = New ViewChqImageReq
                     objViewCHImageReq.DocketNo = CInt(dr.Item("ReqID"))
                     g_objMDIMain.ShowActivity("Request For View Cheque Image")
-                    If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objViewCHImageReq), MessageCodes.eMessageCodes_ViewCheckImageRequest) = False Then
+                    If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objViewCHImageReq), MessageCodes.ImageView) = False Then
                         MsgBox("Error in sending View Cheque Image  Request")
                     End If
                 Else
@@ -239,10 +239,10 @@ Public Class frmViewAllLimit
                 Row = cfgViewAllLimit.Rows(intNdx)
                 ' Status cells hold the enum name written by PopulateParamGrid, so the match is on
                 ' those names. A row whose status is none of the four is always hidden.
-                If (Row("Status").ToString() = eStatus.ePending.ToString() AndAlso blnPending = True) OrElse _
-                (Row("Status").ToString() = eStatus.eApproved.ToString() AndAlso blnApproved = True) OrElse _
-                (Row("Status").ToString() = eStatus.ePartlyApproved.ToString() AndAlso blnPartlyApproved = True) OrElse _
-                (Row("Status").ToString() = eStatus.eRejected.ToString() AndAlso blnRejected = True) Then
+                If (Row("Status").ToString() = eStatus.Pending.ToString() AndAlso blnPending = True) OrElse _
+                (Row("Status").ToString() = eStatus.Approved.ToString() AndAlso blnApproved = True) OrElse _
+                (Row("Status").ToString() = eStatus.PartlyApproved.ToString() AndAlso blnPartlyApproved = True) OrElse _
+                (Row("Status").ToString() = eStatus.Rejected.ToString() AndAlso blnRejected = True) Then
                     Row.Visible = True
                 Else
                     Row.Visible = False
@@ -278,9 +278,9 @@ Public Class frmViewAllLimit
     ''' </summary>
     Private Sub PopulateParamGrid(ByVal stReqLimit As ReqLimitData, ByVal gr As Row)
         Try
-            If stReqLimit.Status = eStatus.eApproved Then gr.Style = cfgViewAllLimit.Styles("Approved")
-            If stReqLimit.Status = eStatus.ePartlyApproved Then gr.Style = cfgViewAllLimit.Styles("PartlyApproved")
-            If stReqLimit.Status = eStatus.eRejected Then gr.Style = cfgViewAllLimit.Styles("Rejected")
+            If stReqLimit.Status = eStatus.Approved Then gr.Style = cfgViewAllLimit.Styles("Approved")
+            If stReqLimit.Status = eStatus.PartlyApproved Then gr.Style = cfgViewAllLimit.Styles("PartlyApproved")
+            If stReqLimit.Status = eStatus.Rejected Then gr.Style = cfgViewAllLimit.Styles("Rejected")
             If stReqLimit.Segment.Trim = "C" Then
                 gr.Item("segment") = "Commodity"
                 gr.Item("ReqAmount") = stReqLimit.ReqLimit.M2MlimitFno
@@ -353,9 +353,9 @@ Public Class frmViewAllLimit
     ''' </summary>
     Private Sub PopulateParamGrid1(ByVal stReqLimit As ReqLimitData, ByVal gr As Row)
         Try
-            If stReqLimit.Status = eStatus.eApproved Then gr.Style = cfgViewAllLimit.Styles("Approved")
-            If stReqLimit.Status = eStatus.ePartlyApproved Then gr.Style = cfgViewAllLimit.Styles("PartlyApproved")
-            If stReqLimit.Status = eStatus.eRejected Then gr.Style = cfgViewAllLimit.Styles("Rejected")
+            If stReqLimit.Status = eStatus.Approved Then gr.Style = cfgViewAllLimit.Styles("Approved")
+            If stReqLimit.Status = eStatus.PartlyApproved Then gr.Style = cfgViewAllLimit.Styles("PartlyApproved")
+            If stReqLimit.Status = eStatus.Rejected Then gr.Style = cfgViewAllLimit.Styles("Rejected")
             If stReqLimit.Segment.Trim = "C" Then
                 gr.Item("segment") = "Commodity"
                 gr.Item("M2MLimitCash") = stReqLimit.ReqLimit.M2MlimitFno
@@ -411,7 +411,7 @@ Public Class frmViewAllLimit
                     objViewCHImageReq = New ViewChqImageReq
                     objViewCHImageReq.DocketNo = CInt(dr.Item("ReqID"))
                     g_objMDIMain.ShowActivity("Request For View Cheque Image")
-                    If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objViewCHImageReq), MessageCodes.eMessageCodes_ViewCheckImageRequest) = False Then
+                    If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objViewCHImageReq), MessageCodes.ImageView) = False Then
                         MsgBox("Error in sending View Cheque Image  Request")
                     End If
                 Else
@@ -466,9 +466,9 @@ Public Class frmViewAllLimit
                 If intFoundRow <> -1 Then
                     With cfgViewAllLimit
                         'if limit status is approved then cell backcolor is yellow
-                        If stLimitReq.status = eStatus.eApproved Then .Rows(intFoundRow).Style = .Styles("Approved")
-                        If stLimitReq.status = eStatus.ePartlyApproved Then .Rows(intFoundRow).Style = .Styles("PartlyApproved")
-                        If stLimitReq.status = eStatus.eRejected Then .Rows(intFoundRow).Style = .Styles("Rejected")
+                        If stLimitReq.status = eStatus.Approved Then .Rows(intFoundRow).Style = .Styles("Approved")
+                        If stLimitReq.status = eStatus.PartlyApproved Then .Rows(intFoundRow).Style = .Styles("PartlyApproved")
+                        If stLimitReq.status = eStatus.Rejected Then .Rows(intFoundRow).Style = .Styles("Rejected")
                         ' Segment C takes the FNO M2M value; every other segment takes the cash
                         ' value.
                         If stLimitReq.Segment = "C" Then
@@ -487,9 +487,9 @@ Public Class frmViewAllLimit
                 If intFoundRowSatus <> -1 Then
                     With cfgSingleClient
                         'if limit status is approved then cell backcolor is yellow
-                        If stLimitReq.status = eStatus.eApproved Then .Rows(intFoundRowSatus).Style = cfgViewAllLimit.Styles("Approved")
-                        If stLimitReq.status = eStatus.ePartlyApproved Then .Rows(intFoundRowSatus).Style = cfgViewAllLimit.Styles("PartlyApproved")
-                        If stLimitReq.status = eStatus.eRejected Then .Rows(intFoundRowSatus).Style = cfgViewAllLimit.Styles("Rejected")
+                        If stLimitReq.status = eStatus.Approved Then .Rows(intFoundRowSatus).Style = cfgViewAllLimit.Styles("Approved")
+                        If stLimitReq.status = eStatus.PartlyApproved Then .Rows(intFoundRowSatus).Style = cfgViewAllLimit.Styles("PartlyApproved")
+                        If stLimitReq.status = eStatus.Rejected Then .Rows(intFoundRowSatus).Style = cfgViewAllLimit.Styles("Rejected")
                         .Rows(intFoundRowSatus).Item("AppM2M") = stLimitReq.AppLimit.M2MLimitCash
                         .Rows(intFoundRowSatus).Item("AppMargin") = stLimitReq.AppLimit.MarginCash
                         .Rows(intFoundRowSatus).Item("MarginValue") = stLimitReq.AppLimit.MarginValue

@@ -369,137 +369,140 @@ Public Module mdlClientCommon
             ' Codes not listed are ignored. A handler that throws, for example when its form is
             ' Nothing, is logged here and does not stop the receive loop.
             Select Case iMsgCode
-                Case LimitStructure.mdlStructureServer.MessageCodes.ServerLoginResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.Login
                     ProcessLoginResponse(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.ResetPasswordResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.PwdChangeResponse
                     Dim msgResp As New LimitStructure.mdlStructureServer.ChangePasswordResponse
                     g_ofrmChangePassword.OnResponse(Bytes2Struct(Bytes2Process, msgResp.GetType()))
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.MenuChangeResp
-                    ProcessUsrMenuResponse(Bytes2Process)
+                Case LimitStructure.mdlStructureServer.MessageCodes.UserRights
+                    ProcessUserMenuResponse(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GtXtb2EnobleResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.XtbToEnable
                     ProccesXtbToEnableResponse(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetPredeReasons
+                Case LimitStructure.mdlStructureServer.MessageCodes.PredefinedReasons
                     ProccesPredefinedReasons(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetLimitAmt
+                Case LimitStructure.mdlStructureServer.MessageCodes.LoginIDWiseLimitAmt
                     ProccesLoginIDWiseLimitAmt(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetLimitUpdationLog
+                Case &H36CD ' the limit-closed clients list (a free code between LoginIDWiseLimitAmt and LimitUpdationLog)
+                    ProcessLimitClosedClientCodeList(Bytes2Process)
+
+                Case LimitStructure.mdlStructureServer.MessageCodes.LimitUpdationLog
                     ProcessLimitUpdationLog(Bytes2Process)
 
                 Case LimitStructure.mdlStructureServer.MessageCodes.GetLimitHistoryDate
                     ProcessGetHistoryDate(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetLimitHistoryData
+                Case LimitStructure.mdlStructureServer.MessageCodes.GetHisToricalData
                     ProcessGetHistoryData(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetLimitHistoryDataBP
+                Case LimitStructure.mdlStructureServer.MessageCodes.GetHisToricalDataBP
                     ProcessGetHistoryDataBP(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetLimitHistoryDateClientCode
+                Case LimitStructure.mdlStructureServer.MessageCodes.GetLimitHistoryDateWiseCCode
                     ProcessGetLimitHistoryDateWiseClientCode(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetLimitHistoryDateClientCodeBP
+                Case LimitStructure.mdlStructureServer.MessageCodes.GetLimitHistoryDateWiseCCodeBP
                     ProcessGetLimitHistoryDateWiseClientCodeBP(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetSalesMisReportEntityRes
+                Case LimitStructure.mdlStructureServer.MessageCodes.GetEntityIds
                     ProcessEntityIDs(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetExchData2Resp
+                Case LimitStructure.mdlStructureServer.MessageCodes.GetExchange
                     ProcessExchangeData(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetMbrSalesMisReportRes
+                Case LimitStructure.mdlStructureServer.MessageCodes.BrokGridData
                     ProcessBrokGridData(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetExchangeWiseBaseReportRes
+                Case LimitStructure.mdlStructureServer.MessageCodes.BrokGridExchWiseData
                     ProcessBrokGridExchWiseData(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetDesignationMaster
+                Case LimitStructure.mdlStructureServer.MessageCodes.DesigNationMaster
                     ProcessDesigNationMaster(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetEntityWiseRevenueTrackerRes
+                Case LimitStructure.mdlStructureServer.MessageCodes.BrokGridDataEntityWise
                     ProcessBrokGridDataEntityWise(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetRMPerfRes
+                Case LimitStructure.mdlStructureServer.MessageCodes.RMPerf
                     ProcessRMPerf(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetDateWiseRevenueTrackerRes
+                Case LimitStructure.mdlStructureServer.MessageCodes.BrokGridDataDateWise
                     ProcessBrokGridDataDateWise(Bytes2Process)
 
                 Case LimitStructure.mdlStructureServer.MessageCodes.GETMAPPEDBRIPLIST
                     ProcessGETMappedBrIPLIST(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.ClientCodeManagerMismatchResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.ClientCodeManagerMismatch
                     ProcessClientCodeManagerMismatch(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GtColum2Hide
+                Case LimitStructure.mdlStructureServer.MessageCodes.Column2Hide
                     ProccesColumn2HideResponse(Bytes2Process)
 
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetInitLimit
+                Case LimitStructure.mdlStructureServer.MessageCodes.InitLimit
                     ProcessInitLimit(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetDayLimit
+                Case LimitStructure.mdlStructureServer.MessageCodes.DayLimitReq
                     ProcessDayLimit(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.BrokerageChangeResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.NewLimit
                     ProcessNewLimit(Bytes2Process, True)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.LimitFwdToHOResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.NewLimitMCast
                     ProcessNewLimit(Bytes2Process, False)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.LimitChangeByHOResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.BothReqApproveByHo
                     ProcessNewLimitByHO(Bytes2Process, False, True)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.LimitApproveByHOResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.NewLimitByHOMCast
                     ProcessNewLimitByHO(Bytes2Process, True, False)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetBankName
+                Case LimitStructure.mdlStructureServer.MessageCodes.BankDetails
                     ProcessGetBankName(Bytes2Process)
 
                 ' Rejection and closure by head office share one handler, which reads the status
                 ' from the payload.
-                Case LimitStructure.mdlStructureServer.MessageCodes.RejectFrmHOResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.HOLimitApproval
                     ProcessUpdateStatusByHoResponse(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.CloseFrmHOResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.HOLimitApprovalMCast
                     ProcessUpdateStatusByHoResponse(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.ViewChqImgResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.ImageView
                     ProcessViewChqImageResponse(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.CancelAddLimiReqResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.CancelAddLimitReq
                     ProcessCancelAddLimiReq(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GETSTATUSDETAILS
+                Case LimitStructure.mdlStructureServer.MessageCodes.StatusDetails
                     ProcessStatusDetailsResponse(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.ErrorResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.ErrorMsg
                     ProcessErrorMsgResponse(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.STATUSMSG
+                Case LimitStructure.mdlStructureServer.MessageCodes.Notification
                     ShowHOMsg(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetClntVersionRes
+                Case LimitStructure.mdlStructureServer.MessageCodes.ClientVersionRes
                     ProcessClientVersionRes(Bytes2Process)
 
                 Case LimitStructure.mdlStructureServer.MessageCodes.AutoUpdateResp
                     ProcessAutoUpdateResp(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.PerformShutdownResp
+                Case LimitStructure.mdlStructureServer.MessageCodes.PerformShutdown
                     ProcessPerformShutdownResponse(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetServerConfig
+                Case LimitStructure.mdlStructureServer.MessageCodes.ServerConfig
                     ProcessServerConfig(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetLogoBig
+                Case LimitStructure.mdlStructureServer.MessageCodes.LogoBig
                     ProcessLogoBig(Bytes2Process)
 
-                Case LimitStructure.mdlStructureServer.MessageCodes.GetLogoSmall
+                Case LimitStructure.mdlStructureServer.MessageCodes.LogoSmall
                     ProcessLogoSmall(Bytes2Process)
             End Select
         Catch ex As Exception

@@ -28,7 +28,7 @@ Module mdlDownLoad
             Dim alFiles2Send As ArrayList = Files2DwnLoad(alReqFiles)
             If alFiles2Send.Count > 0 Then
                 For iPktCounter As Integer = 0 To alFiles2Send.Count - 1
-                    If Not (SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(alFiles2Send(iPktCounter)), LimitStructure.mdlStructureServer.MessageCodes.AUTO_UPDATE_REQ)) Then
+                    If Not (SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(alFiles2Send(iPktCounter)), LimitStructure.mdlStructureServer.MessageCodes.AutoUpdateReq)) Then
                         MsgBox("Failed to send AutoUpdate Request to server")
                         Return
                     End If

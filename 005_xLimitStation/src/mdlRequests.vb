@@ -8,7 +8,7 @@ Module mdlRequests
         Try
             Dim pObjVerNo As New LimitStructure.mdlStructureServer.ClientEXEVerNo
             pObjVerNo.VerNo = Application.ProductVersion
-            SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(pObjVerNo), MessageCodes.ClientEXEVersionNo)
+            SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(pObjVerNo), MessageCodes.VerNo)
 
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
@@ -28,7 +28,7 @@ Module mdlRequests
             If IsNothing(gblVar.MachineID) = False Then pObjLoginReq.MachineID = gblVar.MachineID
             pObjLoginReq.LastLoginDt = gblVar.LastLoginDt
 
-            SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(pObjLoginReq), MessageCodes.LoginRequest)
+            SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(pObjLoginReq), MessageCodes.Login)
 
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
@@ -39,7 +39,7 @@ Module mdlRequests
         Try
             Dim pObjLogOff As New ClientCode
             pObjLogOff.ClientCode = gblVar.UserID
-            SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(pObjLogOff), MessageCodes.LogOffRequest)
+            SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(pObjLogOff), MessageCodes.LogOff)
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try

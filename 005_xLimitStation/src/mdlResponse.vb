@@ -381,7 +381,7 @@ Public Module mdlResponse
                         Array.Copy(ChqBytes, iCount * 15000, objChqImg.ImageData, 0, objChqImg.Length)
                         objChqImg.SendComplete = True
                     End If
-                    SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objChqImg), mdlStructureServer.MessageCodes.stAddChqImage)
+                    SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objChqImg), mdlStructureServer.MessageCodes.AddChequeImage)
                 Next
                 Return True
             End If

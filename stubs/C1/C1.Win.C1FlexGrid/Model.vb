@@ -277,8 +277,10 @@ Public Class Column
         End Set
     End Property
 
+    ''' <summary>The column's own style, made from Normal on first use.</summary>
     Public Property Style() As CellStyle
         Get
+            If m_style Is Nothing Then m_style = New CellStyle(Name, m_grid.Styles("Normal"))
             Return m_style
         End Get
         Set(ByVal value As CellStyle)

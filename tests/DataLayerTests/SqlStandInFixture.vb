@@ -11,13 +11,15 @@ Public Class SqlStandInFixture
     Private ReadOnly m_oProcess As Process
     Private ReadOnly m_sDir As String
     Public ReadOnly UdlFile As String
+    Public ReadOnly DbFile As String
 
     Public Sub New()
         m_sDir = Path.Combine(Path.GetTempPath, "DataLayerTests_" & Guid.NewGuid.ToString("N"))
         Dim sDir As String = m_sDir
         Directory.CreateDirectory(sDir)
         Dim sExe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SqlServer.exe")
-        Dim oInfo As New ProcessStartInfo("mono", """" & sExe & """ --port 0 --db """ & Path.Combine(sDir, "Limit.db") & """")
+        DbFile = Path.Combine(sDir, "Limit.db")
+        Dim oInfo As New ProcessStartInfo("mono", """" & sExe & """ --port 0 --db """ & DbFile & """")
         oInfo.UseShellExecute = False
         oInfo.RedirectStandardOutput = True
         m_oProcess = Process.Start(oInfo)

@@ -193,7 +193,7 @@ Public Class frmDuplicateMappedIPDetails
                     End If
                 Next
                 UpdateTitlePopulateDone()
-                tlpTotalRecords.Text = "Total Records : " & cfgMisMatchClIPList.Rows.Count.ToString()
+                tlpTotalRecords.Text = "Total Records : " & (cfgMisMatchClIPList.Rows.Count - cfgMisMatchClIPList.Rows.Fixed).ToString()
             End If
 
         Catch ex As Exception

@@ -221,8 +221,8 @@ Public Class frmEntityWiseRevenueTracker
     Private Sub xtbSearch_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles xtbSearch.KeyDown
         Try
             If e.KeyCode = Keys.Enter Then
-                ' Enter triggers Get Data here only when the box is blank.
-                If xtbSearch.Text.Trim.Length < 1 Then
+                ' Enter triggers Get Data once an entity ID is typed.
+                If xtbSearch.Text.Trim.Length >= 1 Then
                     btnGetData.PerformClick()
                 End If
             End If
@@ -369,9 +369,8 @@ Public Class frmEntityWiseRevenueTracker
     Private Function ISdateValid() As Boolean
         Try
             If radDateRange.Checked Then
-                ' The from date must be strictly earlier than the to date. For example, 1 Apr to 1
-                ' Apr is rejected as a wrong selection.
-                If dtpFrom.Value.Date < dtpTO.Value.Date Then
+                ' The from date must not be later than the to date; 1 Apr to 1 Apr is one day.
+                If dtpFrom.Value.Date <= dtpTO.Value.Date Then
                     Return True
                 Else
                     Return False

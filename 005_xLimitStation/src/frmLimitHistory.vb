@@ -186,9 +186,7 @@ Public Class frmLimitHistory
 
     Private Sub CloseForm()
         Try
-            ' Me.Close raises FormClosing, which also re-enables the menu item that matches
-            ' RepType.
-            g_objMDIMain.mnuLimitRequestHistory.Enabled = True
+            ' Me.Close raises FormClosing, which re-enables the menu item that matches RepType.
             Me.Close()
         Catch ex As Exception
             ErrorLog(ex)
@@ -273,7 +271,7 @@ Public Class frmLimitHistory
                             If Not cfgLimitHistory.Cols.IndexOf("DPStock") = -1 Then cfgLimitHistory.Rows(i)("DPStock") = oHistoryLimit.Data(m).DPStock.ToString
                             If Not cfgLimitHistory.Cols.IndexOf("ProjRisk") = -1 Then cfgLimitHistory.Rows(i)("ProjRisk") = oHistoryLimit.Data(m).ProjRisk.ToString
                             If Not cfgLimitHistory.Cols.IndexOf("ActualRisk") = -1 Then cfgLimitHistory.Rows(i)("ActualRisk") = oHistoryLimit.Data(m).ActualRisk.ToString
-                            If Not cfgLimitHistory.Cols.IndexOf("FNOMargin") = -1 Then cfgLimitHistory.Rows(i)("FNOMargin") = oHistoryLimit.Data(m).ActualRisk.ToString
+                            If Not cfgLimitHistory.Cols.IndexOf("FNOMargin") = -1 Then cfgLimitHistory.Rows(i)("FNOMargin") = oHistoryLimit.Data(m).ReqLimit.MarginFno.ToString
                             If Not cfgLimitHistory.Cols.IndexOf("FinalLimit") = -1 Then cfgLimitHistory.Rows(i)("FinalLimit") = oHistoryLimit.Data(m).FinalLimit.ToString
                             If Not cfgLimitHistory.Cols.IndexOf("OpBal") = -1 Then cfgLimitHistory.Rows(i)("OpBal") = oHistoryLimit.Data(m).OpBal.ToString
                             ' The raw segment code is mapped to a readable name by GetSegmentName.

@@ -294,7 +294,7 @@ Public Class frmSalesMisReport
                             Case eMisReportType.ExchWiseMisReport
                                 ' The exchange-wise report also needs a chosen exchange and uses
                                 ' its own request code.
-                                Dim sExch As String = cmbExch.SelectedItem.ToString.Trim
+                                Dim sExch As String = Convert.ToString(cmbExch.SelectedItem).Trim
                                 If (sExch <> "") Then
 
 
@@ -764,7 +764,6 @@ Public Class frmSalesMisReport
 
     Private Sub CloseForm()
         Try
-            g_objMDIMain.mnuBaseReport.Enabled = True
             Me.Close()
         Catch ex As Exception
             ErrorLog(ex)

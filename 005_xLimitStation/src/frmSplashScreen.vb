@@ -12,7 +12,7 @@ Public Class frmSplashScreen
 
             ' When this file exists the main window opens even with an empty command line, without
             ' setting credentials or server values.
-            If IO.File.Exists(Application.StartupPath & "\colordef.dat") Then
+            If IO.File.Exists(Application.StartupPath & "\ColorDef.dat") Then
                 If Not (sCommand = "") Then
                     Dim sData() As String = Nothing
                     ' Expects at least four comma-separated fields: user ID, password, connection
@@ -27,6 +27,7 @@ Public Class frmSplashScreen
                     gblVar.ConnType = CType(sData(2), eConnType)
                 End If
 
+                SetDefGblParams()
                 If IsNothing(g_objMDIMain) OrElse g_objMDIMain.IsDisposed Then g_objMDIMain = New frmMDIClient()
                 g_objMDIMain.Show()
             Else

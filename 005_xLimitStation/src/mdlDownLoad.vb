@@ -123,6 +123,7 @@ Module mdlDownLoad
                 g_objfrmDownLoad.ShowProgress()
             End If
             If IsNothing(slFilesToUpload.Item(stFileData2Send.FileName.Trim)) Then
+                ReDim Preserve stFileData2Send.FileContent(stFileData2Send.FileLength - 1)
                 slFilesToUpload.Add(stFileData2Send.FileName.Trim, stFileData2Send.FileContent)
                 If stFileData2Send.LastData = 1 Then
                     CreateFile(stFileData2Send.FileName.Trim)
@@ -162,11 +163,11 @@ Module mdlDownLoad
             End If
             Dim sFileFullPath = Application.StartupPath & "\" & sfileName.Trim
             If File.Exists(sFileFullPath) Then
-                Dim sOldPath As String = Application.StartupPath & "\" & Split(sfileName.Trim, ".")(0) & "Old." & Split(sfileName.Trim, ".")(1)
+                Dim sOldPath As String = Application.StartupPath & "\" & Path.GetFileNameWithoutExtension(sfileName.Trim) & "Old" & Path.GetExtension(sfileName.Trim)
                 If File.Exists(sOldPath) Then
                     My.Computer.FileSystem.DeleteFile(sOldPath)
                 End If
-                My.Computer.FileSystem.RenameFile(sFileFullPath, Split(sfileName.Trim, ".")(0) & "Old." & Split(sfileName.Trim, ".")(1))
+                My.Computer.FileSystem.RenameFile(sFileFullPath, Path.GetFileNameWithoutExtension(sfileName.Trim) & "Old" & Path.GetExtension(sfileName.Trim))
             End If
             File.WriteAllBytes(sFileFullPath, slFilesToUpload.Item(sfileName.Trim))
         Catch ex As Exception

@@ -925,7 +925,7 @@ Public Class FrmTBGrid
                             stUpdate.AppLimit.M2MLimitCash = Conv2Sng(0)
                         ElseIf Segment = "COMMODITY" Then
                             stUpdate.Segment = "C"
-                            stUpdate.AppLimit.M2MlimitFno = Conv2Sng(ctbtest.Columns(0))
+                            stUpdate.AppLimit.M2MlimitFno = Conv2Sng(0)
                         ElseIf Segment = "OPTIONS" Then
                             stUpdate.Segment = "O"
                             stUpdate.AppLimit.FNOOption = Conv2Sng(ctbtest.Columns("LimitAmount").CellText(ctbtest.Row))

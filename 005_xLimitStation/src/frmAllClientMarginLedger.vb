@@ -147,7 +147,7 @@ Public Class frmAllClientMarginLedger
                 End If
             Next
 
-            tlpTotalRecords.Text = "Total Records  : " & cfgAllClientMargin.Rows.Count.ToString
+            tlpTotalRecords.Text = "Total Records  : " & (cfgAllClientMargin.Rows.Count - cfgAllClientMargin.Rows.Fixed).ToString
             cfgAllClientMargin.Redraw = True
             UpdateTitlePopulateDone()
 

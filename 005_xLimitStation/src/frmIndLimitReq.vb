@@ -242,7 +242,7 @@ Public Class frmIndLimitReq
             gr("ClientReqID") = stReqLimit.ReqIDClient
             gr("HORemarks") = stReqLimit.HORemarks
             gr("ClientGroup") = g_objLimitReqs.GetClientGroup(stReqLimit.ClientCode.ToString)
-            gr.AllowEditing = g_objLimitReqs.IsChqImgAdded(stReqLimit.ClientCode.Trim, stReqLimit.DocketNo)
+            gr.AllowEditing = g_objLimitReqs.IsChqImgAdded(stReqLimit.ClientCode.Trim, stReqLimit.ReqIDClient)
             gr.ComboList = "..."
 
             If Not stReqLimit.iAppDateTime = 0 Then gr("LimitApproved ") = N2D(CType(stReqLimit.iAppDateTime, UInteger))

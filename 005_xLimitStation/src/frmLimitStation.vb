@@ -153,7 +153,7 @@ Partial Public Class frmLimitStation
             stLimt.RequestMode = CType(Me.cmbMode.SelectedIndex, eRequestBasis)
             stLimt.CustomerType = g_ClientType
             If Me.cmbMode.SelectedIndex = CInt(eRequestBasis.Basis_of_Bank_Cheque) Then
-                stLimt.BankCode = cmbBankName.SelectedText
+                stLimt.BankCode = If(TryCast(cmbBankName.SelectedItem, clsValDescPair)?.Value, "").ToString
                 stLimt.ChequeNo = xtbChequeNo.Text.Trim
                 stLimt.ChqDate = dtpForBankCheque.Value
                 stLimt.isChqImageAdded = Me.xtbFilePath.Text.Trim.Length > 0
@@ -285,7 +285,7 @@ Partial Public Class frmLimitStation
             stLimt.RequestMode = CType(Me.cmbMode.SelectedIndex, eRequestBasis)
             stLimt.CustomerType = g_ClientType
             If Me.cmbMode.SelectedIndex = CInt(eRequestBasis.Basis_of_Bank_Cheque) Then
-                stLimt.BankCode = cmbBankName.SelectedText
+                stLimt.BankCode = If(TryCast(cmbBankName.SelectedItem, clsValDescPair)?.Value, "").ToString
                 stLimt.ChequeNo = xtbChequeNo.Text.Trim
                 stLimt.ChqDate = dtpForBankCheque.Value
                 stLimt.isChqImageAdded = Me.xtbFilePath.Text.Trim.Length > 0
@@ -372,7 +372,7 @@ Partial Public Class frmLimitStation
             stLimt.RequestMode = CType(Me.cmbMode.SelectedIndex, eRequestBasis)
             stLimt.CustomerType = g_ClientType
             If Me.cmbMode.SelectedIndex = CInt(eRequestBasis.Basis_of_Bank_Cheque) Then
-                stLimt.BankCode = cmbBankName.SelectedText
+                stLimt.BankCode = If(TryCast(cmbBankName.SelectedItem, clsValDescPair)?.Value, "").ToString
                 stLimt.ChequeNo = xtbChequeNo.Text.Trim
                 stLimt.ChqDate = dtpForBankCheque.Value
                 stLimt.isChqImageAdded = Me.xtbFilePath.Text.Trim.Length > 0
@@ -670,6 +670,7 @@ Partial Public Class frmLimitStation
             Me.picImageUploaded.Image = New Bitmap(Application.StartupPath + "\remove.png")
             ' A single space trims to nothing, so a later save sets isChqImageAdded to False.
             Me.xtbFilePath.Text = " "
+            Me.xtbFilePath.Tag = Nothing
             info.SetToolTip(Me.picImageUploaded, "Image Removed. Click on Browse button to Select Cheque Image")
             iFlag = 2
         End If
@@ -686,8 +687,8 @@ Partial Public Class frmLimitStation
 
     Private Sub AfterFormload()
         Try
-            PopCmbClCd()
             CreateCmbMode()
+            PopCmbClCd()
             ' Checking Equity fires the CheckedChanged handler, which runs the calculation for BPT
             ' and JMF.
             Me.radEquity.Checked = True
@@ -748,6 +749,7 @@ Partial Public Class frmLimitStation
             Me.xtbLimitAmount.Text = "0"
             Me.xtbChequeNo.Text = ""
             Me.xtbFilePath.Text = ""
+            Me.xtbFilePath.Tag = Nothing
             Me.picImageUploaded.Image = Nothing
         Catch exp As Exception
             ErrorLog(exp)
@@ -1236,7 +1238,7 @@ Partial Public Class frmLimitStation
                         ' are appended; cmbClientCode_SelectedIndexChanged clears the list.
                         If i.Data(j).BankName.Trim() <> "" AndAlso Asc(i.Data(j).BankName.Trim()) <> 0 Then
                             With cmbBankName
-                                .Items.Add(i.Data(j).BankName.ToString)
+                                .Items.Add(New clsValDescPair(i.Data(j).BankCode, i.Data(j).BankName))
                             End With
                         End If
                     Next
@@ -1320,7 +1322,7 @@ Partial Public Class frmLimitStation
             Dim a As Double
             Dim b As Double
             b = 0
-            a = Replace(Me.xtbLimitAmount.Text, "", "0")
+            a = Conv2Dbl(Me.xtbLimitAmount.Text)
             Me.lblMarginAmt.Text = 0
             If Me.radEquity.Checked = True Then
                 ' Math.Round uses banker's rounding, so 2.5 becomes 2 and 3.5 becomes 4.
@@ -1364,7 +1366,7 @@ Partial Public Class frmLimitStation
             Dim a As Double
             Dim b As Double
             b = 0
-            a = Replace(Me.xtbLimitAmount.Text, "", "0")
+            a = Conv2Dbl(Me.xtbLimitAmount.Text)
             If Me.radEquity.Checked = True Then
                 tlpDepositCash.Text = "Deposit Cash :" + g_objLimitReqs.GetCashDepositAmt(Me.cmbClientCode.Text).ToString + " "
                 tlpDepositFNO.Text = "Margin :" + g_objLimitReqs.GetAppMargin(Me.cmbClientCode.Text).ToString + " "
@@ -1405,7 +1407,7 @@ Partial Public Class frmLimitStation
             Dim a As Double
             Dim b As Double
             b = 0
-            a = Replace(Me.xtbLimitAmount.Text, "", "0")
+            a = Conv2Dbl(Me.xtbLimitAmount.Text)
             If Me.radEquity.Checked = True Then
                 tlpDepositCash.Text = "Deposit Cash :" + g_objLimitReqs.GetCashDepositAmt(Me.cmbClientCode.Text).ToString + " "
                 tlpDepositFNO.Text = "Margin :" + g_objLimitReqs.GetAppMargin(Me.cmbClientCode.Text).ToString + " "
@@ -1485,7 +1487,7 @@ Partial Public Class frmLimitStation
     Private Sub CalculateEquityMargin()
         Try
             Dim a As Double
-            a = Replace(Me.xtbLimitAmount.Text, "", "0")
+            a = Conv2Dbl(Me.xtbLimitAmount.Text)
             m_iMaxlimitAmt = Math.Round(g_objLimitReqs.GetMaxM2MLimitCash(Me.cmbClientCode.Text.Trim))
             m_iMaxFNOExpo = Math.Round(g_objLimitReqs.GetMaxFNOExposure(Me.cmbClientCode.Text.Trim))
             m_iDeposit = Math.Round(g_objLimitReqs.GetCashDepositAmt(Me.cmbClientCode.Text.Trim))

@@ -352,7 +352,7 @@ Public Class frmLimitStationForHo
             gr.Item("AppM2MLimitCash") = stReqLimit.ReqLimit.M2MLimitCash
             gr.Item("AppM2MLimitFNO") = stReqLimit.ReqLimit.M2MlimitFno
             gr.Item("AppCashMargin") = stReqLimit.ReqLimit.MarginCash
-            gr.Item("AppMarginFNO") = stReqLimit.ReqLimit.M2MlimitFno
+            gr.Item("AppMarginFNO") = stReqLimit.ReqLimit.MarginFno
 
             gr.Item(cAPPFNOEXPOSURE) = stReqLimit.ReqLimit.FNOExposure
             gr.Item(cAPPFNOOPTION) = stReqLimit.ReqLimit.FNOOption
@@ -394,6 +394,7 @@ Public Class frmLimitStationForHo
             ' per added request, so the cost grows with the grid.
             Me.cfgViewAllLimit.AutoSizeCols(1, Me.cfgViewAllLimit.Cols.Count - 1, 3)
             m_iUserDataCount += 1
+            gr.UserData = m_iUserDataCount
 
 
             ' The counter is incremented before Add so this key is new. The detail rows added
@@ -495,7 +496,7 @@ Public Class frmLimitStationForHo
             gr.Item("AppM2MLimitCash") = stInitLimit.InitLimit.M2MLimitCash
             gr.Item("AppM2MLimitFNO") = stInitLimit.InitLimit.M2MlimitFno
             gr.Item("AppCashMargin") = stInitLimit.InitLimit.MarginCash
-            gr.Item("AppMarginFNO") = stInitLimit.InitLimit.M2MlimitFno
+            gr.Item("AppMarginFNO") = stInitLimit.InitLimit.MarginFno
 
             gr.Item(cAPPFNOEXPOSURE) = stInitLimit.InitLimit.FNOExposure
             gr.Item(cAPPFNOOPTION) = stInitLimit.InitLimit.FNOOption
@@ -576,7 +577,7 @@ Public Class frmLimitStationForHo
             gr.Item("AppM2MLimitCash") = stReqLimit.ReqLimit.M2MLimitCash
             gr.Item("AppM2MLimitFNO") = stReqLimit.ReqLimit.M2MlimitFno
             gr.Item("AppCashMargin") = stReqLimit.ReqLimit.MarginCash
-            gr.Item("AppMarginFNO") = stReqLimit.ReqLimit.M2MlimitFno
+            gr.Item("AppMarginFNO") = stReqLimit.ReqLimit.MarginFno
             gr.Item(cAPPFNOEXPOSURE) = stReqLimit.ReqLimit.FNOExposure
             gr.Item(cAPPFNOOPTION) = stReqLimit.ReqLimit.FNOOption
             gr.Item(cHOREMARKS) = stReqLimit.HORemarks
@@ -639,19 +640,15 @@ Public Class frmLimitStationForHo
             gr.Item("AppM2MLimitCash") = stReqLimit.ReqLimit.M2MLimitCash
             gr.Item("AppM2MLimitFNO") = stReqLimit.ReqLimit.M2MlimitFno
             gr.Item("AppCashMargin") = stReqLimit.ReqLimit.MarginCash
-            gr.Item("AppMarginFNO") = stReqLimit.ReqLimit.M2MlimitFno
+            gr.Item("AppMarginFNO") = stReqLimit.ReqLimit.MarginFno
             gr.Item(cAPPFNOEXPOSURE) = stReqLimit.ReqLimit.FNOExposure
             gr.Item(cAPPFNOOPTION) = stReqLimit.ReqLimit.FNOOption
             gr.Item(cHOREMARKS) = stReqLimit.HORemarks
             gr.Item(cBRANCHREMARKS) = stReqLimit.BranchRemarks
 
             'Keeps the request info for the double click on the parent form.
-            gr.UserData = m_iUserDataCount
-            ' The request row keeps the counter value from before the increment, and the status is
-            ' stored under the incremented key that the detail rows receive. Example: counter 4
-            ' gives the row UserData 4, key 5 holds its status, and its detail rows get UserData
-            ' 5.
             m_iUserDataCount = m_iUserDataCount + 1
+            gr.UserData = m_iUserDataCount
             m_HtGridUserdatainfo.Add(m_iUserDataCount, stReqLimit.Status.ToString)
             gr.Item(cCLIENTCODE) = stReqLimit.ClientCode.ToString()
             gr.AllowEditing = (stReqLimit.Status = eStatus.Pending)
@@ -663,10 +660,8 @@ Public Class frmLimitStationForHo
 
 
             Dim lstReqLimits As Hashtable = g_objLimitReqs.GetLimitReqs(stReqLimit.ClientCode.ToString.Trim)
-            ' These read the grid's selected row (RowSel), not gr, so the bar shows the selected
-            ' row's client.
-            Me.tlpDepositCash.Text = "Deposit Cash :" & CStr(g_objLimitReqs.GetCashDepositAmt((CType(Me.cfgViewAllLimit.Rows(Me.cfgViewAllLimit.RowSel).Item(cCLIENTCODE), Object)).ToString)) & " "
-            Me.tlpDepositFNO.Text = "Deposit FNO :" & CStr(g_objLimitReqs.GetFnoDepositAmt((CType(Me.cfgViewAllLimit.Rows(Me.cfgViewAllLimit.RowSel).Item(cCLIENTCODE), Object)).ToString)) & " "
+            Me.tlpDepositCash.Text = "Deposit Cash :" & CStr(g_objLimitReqs.GetCashDepositAmt((CType(gr.Item(cCLIENTCODE), Object)).ToString)) & " "
+            Me.tlpDepositFNO.Text = "Deposit FNO :" & CStr(g_objLimitReqs.GetFnoDepositAmt((CType(gr.Item(cCLIENTCODE), Object)).ToString)) & " "
             ' With no table for the client, no detail rows are added.
             If Not lstReqLimits Is Nothing Then
                 With Me.cfgViewAllLimit
@@ -973,7 +968,7 @@ Public Class frmLimitStationForHo
                     Me.cfgViewAllLimit.Rows(iRowTobeModified).Item("AppM2MLimitCash") = stLimitReq.AppLimit.M2MLimitCash
                     Me.cfgViewAllLimit.Rows(iRowTobeModified).Item("AppM2MLimitFNO") = stLimitReq.AppLimit.M2MlimitFno
                     Me.cfgViewAllLimit.Rows(iRowTobeModified).Item("AppCashMargin") = stLimitReq.AppLimit.MarginCash
-                    Me.cfgViewAllLimit.Rows(iRowTobeModified).Item("AppMarginFNO") = stLimitReq.AppLimit.M2MlimitFno
+                    Me.cfgViewAllLimit.Rows(iRowTobeModified).Item("AppMarginFNO") = stLimitReq.AppLimit.MarginFno
                     If m_HtGridUserdatainfo.Contains(idex) Then
                         m_HtGridUserdatainfo(idex) = CStr(stLimitReq.status.ToString)
                     End If

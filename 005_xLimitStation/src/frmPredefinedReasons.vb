@@ -63,7 +63,7 @@ Public Class frmPredefinedReasons
                     ' reasons fill rows 1 to 3.
                     .Rows(intCount + 1).Item(1) = CStr(g_alReasons(intCount))
                 Next
-                .AutoSizeCols(0, cfgReasons.Cols.Count, 3)
+                .AutoSizeCols(0, cfgReasons.Cols.Count - 1, 3)
             End With
         Catch ex As Exception
             Call ErrorLog(ex)

@@ -98,10 +98,10 @@ Public Class frmReqApproveByHo
             objRef.ApprovedBy = gblVar.UserID.Trim
             ' A blank client type only raises a warning, and the request is still built and sent
             ' with an empty CustomerType.
-            If gblVar.ClientType.ToString.Trim = "" Then
+            If g_ClientType.Trim = "" Then
                 MsgBox("Client Type is Blank", MsgBoxStyle.OkOnly)
             End If
-            objRef.CustomerType = gblVar.ClientType.ToString.Trim
+            objRef.CustomerType = g_ClientType.Trim
             objRef.GroupID = g_objLimitReqs.GetGroupID(cmbClientCode.SelectedItem.ToString.Trim())
             Dim b() As Byte = Struct2Bytes(objRef)
             Dim obj As New ReqLimitData
@@ -146,7 +146,7 @@ Public Class frmReqApproveByHo
             ElseIf radOptions.Checked Then
                 m_iMaxlimitAmt = g_objLimitReqs.GetMaxFNOOption(cmbClientCode.Text.Trim())
                 m_Margin = 0
-                m_iDeposit = g_objLimitReqs.GetFnoDepositAmt(cmbClientCode.Text).ToString()
+                m_iDeposit = g_objLimitReqs.GetOptDepositAmt(cmbClientCode.Text).ToString()
                 If m_iMaxlimitAmt < m_iDeposit Then
                     lblMarginAmt.Text = Conv2Sng(xtbMargin.Text) + m_iDeposit
                 Else
@@ -296,7 +296,7 @@ Public Class frmReqApproveByHo
                 m_Margin = CLng(g_objLimitReqs.GetAppMarginFNO(cmbClientCode.Text.ToString.Trim()))
             ElseIf radOptions.Checked Then
                 m_iMaxlimitAmt = g_objLimitReqs.GetMaxFNOOption(cmbClientCode.Text.Trim())
-                m_iDeposit = g_objLimitReqs.GetCashDepositAmt(cmbClientCode.Text.Trim.ToString)
+                m_iDeposit = g_objLimitReqs.GetOptDepositAmt(cmbClientCode.Text.Trim.ToString)
                 m_Margin = 0
             End If
             ' Setting the text raises xtbMargin_TextChanged, and the next lines then set the

@@ -89,7 +89,7 @@ Public Class frmUserIDWiseLimit
         Try
             UpdateTitlePopulatingData()
             With cfgUsersLimit
-                If IsNothing(g_htLoginIDWiseLimitAmtClone) = False Then
+                If g_htLoginIDWiseLimitAmtClone.Count > 0 Then
                     ' Dropping to the fixed rows clears old data rows, and the second step sizes
                     ' the grid to one row per key.
                     .Rows.Count = .Rows.Fixed

@@ -265,7 +265,7 @@ Public Class frmViewAllLimit
     End Function
     Public Function FindReqIDRow1(ByVal ReqID As Integer) As Integer
         Try
-            Dim ColNumberReqID As Short = CType(cfgViewAllLimit.Cols("ReqID").Index, Short)
+            Dim ColNumberReqID As Short = CType(cfgSingleClient.Cols("ReqID").Index, Short)
             Return cfgSingleClient.FindRow(CStr(ReqID), 0, ColNumberReqID, False, True, False)
         Catch ex As Exception
             ErrorLog(ex)
@@ -487,10 +487,10 @@ Public Class frmViewAllLimit
                 If intFoundRowSatus <> -1 Then
                     With cfgSingleClient
                         'if limit status is approved then cell backcolor is yellow
-                        If stLimitReq.status = eStatus.Approved Then .Rows(intFoundRowSatus).Style = cfgViewAllLimit.Styles("Approved")
-                        If stLimitReq.status = eStatus.PartlyApproved Then .Rows(intFoundRowSatus).Style = cfgViewAllLimit.Styles("PartlyApproved")
-                        If stLimitReq.status = eStatus.Rejected Then .Rows(intFoundRowSatus).Style = cfgViewAllLimit.Styles("Rejected")
-                        .Rows(intFoundRowSatus).Item("AppM2M") = stLimitReq.AppLimit.M2MLimitCash
+                        If stLimitReq.status = eStatus.Approved Then .Rows(intFoundRowSatus).Style = .Styles("Approved")
+                        If stLimitReq.status = eStatus.PartlyApproved Then .Rows(intFoundRowSatus).Style = .Styles("PartlyApproved")
+                        If stLimitReq.status = eStatus.Rejected Then .Rows(intFoundRowSatus).Style = .Styles("Rejected")
+                        .Rows(intFoundRowSatus).Item("AppM2M") = If(stLimitReq.Segment = "C", stLimitReq.AppLimit.M2MlimitFno, stLimitReq.AppLimit.M2MLimitCash)
                         .Rows(intFoundRowSatus).Item("AppMargin") = stLimitReq.AppLimit.MarginCash
                         .Rows(intFoundRowSatus).Item("MarginValue") = stLimitReq.AppLimit.MarginValue
                         .Rows(intFoundRowSatus).Item("Status") = stLimitReq.status.ToString()

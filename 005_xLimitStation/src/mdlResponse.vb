@@ -473,6 +473,9 @@ Public Module mdlResponse
             If mdlCommon.g_ofrmViewAllLimit IsNot Nothing AndAlso Not mdlCommon.g_ofrmViewAllLimit.IsDisposed Then
                 mdlCommon.g_ofrmViewAllLimit.UpdateLimit(UpdateStatus)
             End If
+            If mdlCommon.g_ofrmLimitHO IsNot Nothing AndAlso Not mdlCommon.g_ofrmLimitHO.IsDisposed Then
+                mdlCommon.g_ofrmLimitHO.UpdateApprovalLimit(UpdateStatus)
+            End If
 
             ' The TB grid and the individual request window get CurrentLimit as well as the total,
             ' so they can show this approval next to the new total.
@@ -506,7 +509,7 @@ Public Module mdlResponse
                 SyncLock (m_htChqImage)
                     If m_htChqImage.Contains(objChqImg.DocketNo) Then
                         arrChqImg = LimitStructure.mdlCommon.AddUp(m_htChqImage(objChqImg.DocketNo), objChqImg.ImageData)
-                        ReDim Preserve arrChqImg((m_htChqImage.Count * 15000) + objChqImg.Length - 1)
+                        ReDim Preserve arrChqImg(CType(m_htChqImage(objChqImg.DocketNo), Byte()).Length + objChqImg.Length - 1)
                         ' The entry is removed so that a later request for the same docket starts
                         ' from an empty buffer.
                         m_htChqImage.Remove(objChqImg.DocketNo)

@@ -62,8 +62,8 @@ Public Module mdlLimitHandlers
         s.Send(MessageCodes.NewLimit, resp)
         Broadcast(MessageCodes.NewLimitMCast, resp, Function(o) o IsNot s AndAlso o.LoggedIn AndAlso o.IsHO)
         If bDirect Then
-            PostToMSMQ(bl, ToUpdate(resp))
             PushLimits(bl)
+            PostToMSMQ(bl, ToUpdate(resp), resp.CustomerType)
         End If
     End Sub
 
@@ -136,12 +136,16 @@ Public Module mdlLimitHandlers
             SendError(s, MessageCodes.UpdateStatusByHo, r.Msg & " " & st.DocketNo)
             Return
         End If
-        st.iAppDateTime = CLng(Table(r).Rows(0)("iAppDateTime"))
+        ' The approval forms send no segment: the stored request's, as MSMQ and the clients read it.
+        Dim row As DataRow = Table(r).Rows(0)
+        st.iAppDateTime = CLng(row("iAppDateTime"))
+        If st.Segment = "" Then st.Segment = row("Segment").ToString
+        If st.CustomerType = "" Then st.CustomerType = row("CustomerType").ToString
         Log(s, "request " & st.DocketNo & " " & st.status.ToString)
         s.Send(MessageCodes.HOLimitApproval, st)
         Broadcast(MessageCodes.HOLimitApprovalMCast, st, Function(o) o IsNot s AndAlso o.LoggedIn)
-        If st.status = eStatus.Approved OrElse st.status = eStatus.PartlyApproved Then PostToMSMQ(bl, st)
         PushLimits(bl)
+        If st.status = eStatus.Approved OrElse st.status = eStatus.PartlyApproved Then PostToMSMQ(bl, st, row("CustomerType").ToString)
     End Sub
 
     ''' <summary>HO's own ad hoc ADD / UPDATE (14024): stored approved (AddNewLimitByHo), posted to MSMQ, echoed to the sender and relayed to every other client.</summary>
@@ -163,8 +167,8 @@ Public Module mdlLimitHandlers
         Log(s, "ad hoc limit " & resp.DocketNo & " for " & resp.ClientCode)
         s.Send(MessageCodes.BothReqApproveByHo, resp)
         Broadcast(MessageCodes.NewLimitByHOMCast, resp, Function(o) o IsNot s AndAlso o.LoggedIn)
-        PostToMSMQ(bl, ToUpdate(resp))
         PushLimits(bl)
+        PostToMSMQ(bl, ToUpdate(resp), resp.CustomerType)
     End Sub
 
     Private Function ToUpdate(ByVal req As ReqLimitData) As UpdateStatusHo
@@ -174,16 +178,22 @@ Public Module mdlLimitHandlers
             .iAdHocLimit = req.iAdHocLimit, .RequestMode = req.RequestMode, .iAppDateTime = req.iAppDateTime}
     End Function
 
-    ''' <summary>clsBusLogic.UpdateMSMQ as the real server calls it; a failure is logged and does not stop the reply.</summary>
-    Private Sub PostToMSMQ(ByVal bl As LimitDataLayer.clsBusLogic, ByVal st As UpdateStatusHo)
-        Try
-            If Not m_bIPsLoaded Then m_bIPsLoaded = bl.ReloadIpAddress()
-            Dim r As FuncResponse = bl.UpdateMSMQ(st, st.CustomerType)
-            Log(Nothing, "MSMQ for " & st.ClientCode & ": " & If(r.bStatus, "posted", If(CStr(r.Msg) = "2", "client not mapped", "failed")))
-        Catch ex As Exception
-            ClassLibrary.mdlCommon.ErrorLog(ex)
-            Log(Nothing, "MSMQ for " & st.ClientCode & " failed: " & ex.Message)
-        End Try
+    ''' <summary>
+    ''' clsBusLogic.UpdateMSMQ as the real server calls it, on the client's route (its CustomerType),
+    ''' off the session's thread: a slow or failing queue is logged and holds up no reply.
+    ''' </summary>
+    Private Sub PostToMSMQ(ByVal bl As LimitDataLayer.clsBusLogic, ByVal st As UpdateStatusHo, ByVal sRoute As String)
+        Threading.ThreadPool.QueueUserWorkItem(
+            Sub(o)
+                Try
+                    If Not m_bIPsLoaded Then m_bIPsLoaded = bl.ReloadIpAddress()
+                    Dim r As FuncResponse = bl.UpdateMSMQ(st, sRoute)
+                    Log(Nothing, "MSMQ for " & st.ClientCode & ": " & If(r.bStatus, "posted", If(CStr(r.Msg) = "2", "client not mapped", "failed")))
+                Catch ex As Exception
+                    ClassLibrary.mdlCommon.ErrorLog(ex)
+                    Log(Nothing, "MSMQ for " & st.ClientCode & " failed: " & ex.Message)
+                End Try
+            End Sub)
     End Sub
 
     ''' <summary>The login-wise limits again to every logged-in client, so their available amounts follow the decision.</summary>

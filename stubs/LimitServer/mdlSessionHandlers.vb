@@ -82,7 +82,7 @@ Public Module mdlSessionHandlers
         SyncLock g_slLoggedIn
             g_slLoggedIn.Remove(s.Id)
             For Each other As clsSession In Sessions()
-                If other IsNot s AndAlso g_slLoggedIn.Contains(other.Id) AndAlso False Then g_slLoggedIn.Remove(other.Id)
+                If other IsNot s AndAlso g_slLoggedIn.Contains(other.Id) AndAlso other.IsGone Then g_slLoggedIn.Remove(other.Id)
             Next
             resp = bl.ValidateLogin(req, g_slLoggedIn)
             If resp.bStatus Then g_slLoggedIn.Add(s.Id, sUserID)

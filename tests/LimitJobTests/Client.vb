@@ -3,6 +3,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports xLimitStation
 Imports xLimitStation.mdlCommon
+Imports Xunit
 
 ''' <summary>
 ''' The client program in this process (one per process: its state is global), on Ui's thread:
@@ -62,3 +63,4 @@ Friend Module Client
         Return Ui.Get(getForm)
     End Function
 End Module
+

@@ -7,9 +7,9 @@ Imports xLimitStation.mdlCommon
 Imports Xunit
 
 ''' <summary>
-''' The limit-request jobs end to end: this process runs the client program (its forms' own code),
-''' a Peer plays the other client, both against the SQL Server and Limit server stand-ins.
-''' Run under xvfb-run with MONO_IOMAP=all.
+''' The limit-request jobs end to end: this process runs the client program (its forms' own code,
+''' on Ui's thread), a Peer plays the other client, both against the SQL Server and Limit server
+''' stand-ins. Run under xvfb-run with MONO_IOMAP=all.
 ''' </summary>
 Public Class LimitJobTests
     Implements IClassFixture(Of StandIns)
@@ -21,53 +21,149 @@ Public Class LimitJobTests
     End Sub
 
     ''' <summary>
-    ''' Branch: New Limit Request for NIR01 by Bank Transfer with a 40 KB cheque image. HO sees it
-    ''' (forwarded, with the bank's code) and gets the image back whole; HO's approval then changes
-    ''' the branch's row and the branch user's available limit.
+    ''' Branch: New Limit Request for NIR01 by bank cheque with a 40 KB image. HO gets it forwarded
+    ''' (with the bank's code) and the image back whole; HO's approval then changes the branch's
+    ''' row and the branch user's available limit.
     ''' </summary>
     <Fact>
     Public Sub BranchRequestWithChequeReachesHOAndApprovalComesBack()
-        Using ho As New Peer(m_fx.Port, "HO01", "ho123")
-            Client.LoginAs("BR01", "branch123")
-            Dim f As frmLimitStation = OpenLimitStation()
-            Ctl(Of ComboBox)(f, "cmbClientCode").SelectedItem = "NIR01"
-            Ctl(Of Control)(f, "xtbLimitAmount").Text = "100000"
-            Dim cmbBank As ComboBox = Ctl(Of ComboBox)(f, "cmbBankName")
-            Ctl(Of ComboBox)(f, "cmbMode").SelectedIndex = eRequestBasis.Basis_of_Bank_Cheque
-            Assert.True(Pump(Function() cmbBank.Items.Count > 0))
-            cmbBank.SelectedIndex = 0
-            Ctl(Of Control)(f, "xtbChequeNo").Text = "CHQ123"
+        Client.LoginAs(m_fx, "BR01", "branch123")
+        Using ho As New Peer(m_fx.LimitPort, "HO01", "ho123")
+            Dim f As frmLimitStation = OpenFromMenu("mnuLimit_New", Function() g_ofrmLimit)
             Dim sImg As String = ChequeImageFile()
-            Ctl(Of Control)(f, "xtbFilePath").Text = sImg
-            f.ConvertImageFiletoBytes(sImg)
-            Dim btnSave As Button = Ctl(Of Button)(f, "btnSave")
-            btnSave.Enabled = CBool(CallPrivate(f, "CheckValidation"))
-            btnSave.PerformClick()
+            Ui.Run(Sub()
+                       Ctl(Of ComboBox)(f, "cmbClientCode").SelectedItem = "NIR01"
+                       Ctl(Of Control)(f, "xtbLimitAmount").Text = "100000"
+                       Ctl(Of ComboBox)(f, "cmbMode").SelectedIndex = eRequestBasis.Basis_of_Bank_Cheque
+                   End Sub)
+            Dim cmbBank As ComboBox = Ctl(Of ComboBox)(f, "cmbBankName")
+            Assert.True(Ui.WaitFor(Function() cmbBank.Items.Count > 0))
+            Ui.Run(Sub()
+                       cmbBank.SelectedIndex = 0
+                       Ctl(Of Control)(f, "xtbChequeNo").Text = "CHQ123"
+                       Ctl(Of Control)(f, "xtbFilePath").Text = sImg
+                       f.ConvertImageFiletoBytes(sImg)
+                       CallPrivate(f, "xtb_LostFocus", Nothing, EventArgs.Empty)
+                       Ctl(Of Button)(f, "btnSave").PerformClick()
+                   End Sub)
 
             Dim req As ReqLimitData = Peer.Decode(Of ReqLimitData)(ho.WaitFor(MessageCodes.NewLimitMCast))
             Assert.Equal("NIR01", req.ClientCode)
             Assert.Equal("ICICI", req.BankCode)
             Assert.True(req.isChqImageAdded)
-            Dim cfg As C1.Win.C1FlexGrid.C1FlexGrid = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "cfgParams")
-            Assert.True(Pump(Function() f.FindReqIDRow(req.DocketNo) > 0))
-
-            ' HO asks for the image once the branch has uploaded it.
+            Assert.True(Ui.WaitFor(Function() f.FindReqIDRow(req.DocketNo) > 0))
+            ' HO gets the image back whole once the branch has uploaded it.
             Assert.Equal(File.ReadAllBytes(sImg), ViewImage(ho, req.DocketNo))
 
-            Dim sAvail As String = Ctl(Of ToolStripItem)(f, "tlpAvailableLimit").Text
+            Dim sAvail As String = Ui.Get(Function() Ctl(Of ToolStripItem)(f, "tlpAvailableLimit").Text)
             ho.Send(MessageCodes.UpdateStatusByHo, New UpdateStatusHo With {.DocketNo = req.DocketNo, .ReqIDClient = req.ClientReqID,
                     .status = eStatus.Approved, .ClientCode = "NIR01", .Segment = "E", .ApproveBy = "HO01", .GroupID = "", .HORemarks = "ok",
                     .AppLimit = New LimitData With {.M2MLimitCash = 150000, .MarginCash = 20000, .MarginValue = 150000}})
-            Dim iRow As Integer = f.FindReqIDRow(req.DocketNo)
-            Assert.True(Pump(Function() CStr(cfg.Rows(iRow)("Status")) = "Approved" AndAlso Ctl(Of ToolStripItem)(f, "tlpAvailableLimit").Text <> sAvail), sAvail)
-            Assert.Equal(150000.0, CDbl(cfg.Rows(iRow)("AppM2M")))
+            Dim cfg As C1.Win.C1FlexGrid.C1FlexGrid = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "cfgParams")
+            Assert.True(Ui.WaitFor(Function() CStr(cfg.Rows(f.FindReqIDRow(req.DocketNo))("Status")) = "Approved"))
+            Assert.Equal(150000.0, Ui.Get(Function() CDbl(cfg.Rows(f.FindReqIDRow(req.DocketNo))("AppM2M"))))
+            Assert.True(Ui.WaitFor(Function() Ctl(Of ToolStripItem)(f, "tlpAvailableLimit").Text <> sAvail), sAvail)
         End Using
     End Sub
 
-    Private Function OpenLimitStation() As frmLimitStation
-        Ctl(Of ToolStripMenuItem)(g_objMDIMain, "mnuLimit_New").PerformClick()
-        Assert.True(Pump(Function() g_ofrmLimit IsNot Nothing AndAlso Ctl(Of ComboBox)(g_ofrmLimit, "cmbMode").Items.Count = 3))
-        Return g_ofrmLimit
+    ''' <summary>
+    ''' HO: a branch request arriving while Limit Approval is open shows in its grid; submitting it
+    ''' still Pending, or approved with a negative amount, is refused by the form; approved with
+    ''' amounts it goes to the branch and locks the row.
+    ''' </summary>
+    <Fact>
+    Public Sub HOApprovesABranchRequestFromTheLimitApprovalGrid()
+        Client.LoginAs(m_fx, "HO01", "ho123")
+        Using br As New Peer(m_fx.LimitPort, "BR01", "branch123")
+            Dim f As frmLimitStationForHo = OpenFromMenu("mnuLimit_Approve", Function() g_ofrmLimitHO)
+            Dim req As ReqLimitData = SendRequest(br, "BPT01", 50000)
+            Dim cfg As C1.Win.C1FlexGrid.C1FlexGrid = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "cfgViewAllLimit")
+            Assert.True(Ui.WaitFor(Function() f.FindReqIDRow(req.DocketNo) > 0))
+            Dim iRow As Integer = Ui.Get(Function() f.FindReqIDRow(req.DocketNo))
+            Dim key = Sub(k As Keys) Ui.Run(Sub()
+                                                 cfg.Row = iRow : cfg.RowSel = iRow
+                                                 CallPrivate(f, "cfgViewAllLimit_KeyDown", cfg, New KeyEventArgs(k))
+                                             End Sub)
+            key(Keys.F4)
+            Assert.True(Ui.WaitFor(Function() Ui.Shown.Contains("Request is still pending. Cannot send")))
+            key(Keys.F5)
+            Ui.Run(Sub() cfg.Rows(iRow)("AppM2MLimitCash") = -5)
+            key(Keys.F4)
+            Assert.True(Ui.WaitFor(Function() Ui.Shown.Contains("Amont Can not be Negative.Enter Amount Again")))
+            Ui.Run(Sub()
+                       cfg.Rows(iRow)("AppM2MLimitCash") = 60000
+                       cfg.Rows(iRow)("AppMarginFNO") = 0
+                   End Sub)
+            Dim lBefore As Long = Ui.Get(Function() CLng(g_htLoginIDWiseLimitAmt("HO01")))
+            key(Keys.F4)
+
+            Dim st As UpdateStatusHo = Peer.Decode(Of UpdateStatusHo)(br.WaitFor(MessageCodes.HOLimitApprovalMCast))
+            Assert.Equal(req.DocketNo, st.DocketNo)
+            Assert.Equal(eStatus.Approved, st.status)
+            Assert.Equal(60000.0F, st.AppLimit.M2MLimitCash)
+            Assert.Equal("E", st.Segment)
+            Assert.True(Ui.WaitFor(Function() Not cfg.Rows(iRow).AllowEditing AndAlso cfg.Rows(iRow).Style IsNot Nothing AndAlso cfg.Rows(iRow).Style.Name = "Approved"))
+            ' The approver's login-wise amount moves by the approved margin (10000).
+            Assert.True(Ui.WaitFor(Function() Math.Abs(CLng(g_htLoginIDWiseLimitAmt("HO01")) - lBefore) = 10000), lBefore & " -> " & Ui.Get(Function() CLng(g_htLoginIDWiseLimitAmt("HO01"))))
+        End Using
+    End Sub
+
+    ''' <summary>HO: Request and Approve (ADD, code 14024) is stored approved and relayed to the branch with the program's client type.</summary>
+    <Fact>
+    Public Sub HORequestAndApproveReachesTheBranch()
+        Client.LoginAs(m_fx, "HO01", "ho123")
+        Using br As New Peer(m_fx.LimitPort, "BR01", "branch123")
+            Dim f As frmReqApproveByHo = OpenFromMenu("mnuRequestAndApprove", Function() g_ofrmReqApproveByHo)
+            Ui.Run(Sub()
+                       Ctl(Of ComboBox)(f, "cmbClientCode").SelectedItem = "BPT01"
+                       Ctl(Of ComboBox)(f, "cmbAddUpdate").SelectedItem = "ADD"
+                       Ctl(Of Control)(f, "xtbMargin").Text = "25000"
+                       CallPrivate(f, "btnApprove_Click", Nothing, EventArgs.Empty)
+                   End Sub)
+            Dim req As ReqLimitData = Peer.Decode(Of ReqLimitData)(br.WaitFor(MessageCodes.NewLimitByHOMCast))
+            Assert.Equal("BPT01", req.ClientCode)
+            Assert.Equal(eStatus.Approved, req.Status)
+            Assert.Equal(3S, req.iAdHocLimit)
+            Assert.Equal(25000.0F, req.ReqLimit.CashBuy)
+            Assert.True(Ui.WaitFor(Function() Ui.Shown.Contains("Request sent to server")))
+        End Using
+    End Sub
+
+    ''' <summary>HO: All Client Margin Ledger, Refresh, then Save To Excel writes a file with a row for every client.</summary>
+    <Fact>
+    Public Sub MarginLedgerSavesItsRowsToAnExcelFile()
+        Client.LoginAs(m_fx, "HO01", "ho123")
+        Dim f As frmAllClientMarginLedger = OpenFromMenu("mnuAllClientMarginLedger", Function() g_ofrmAllClientMarginLedger)
+        Dim sFile As String = Path.Combine(Path.GetTempPath, "ledger_" & Guid.NewGuid.ToString("N") & ".xls")
+        Ui.Run(Sub()
+                   ' The Save As dialog is answered with sFile.
+                   Dim tmr As New Timer With {.Interval = 200}
+                   AddHandler tmr.Tick, Sub()
+                                            For Each d As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "DialogForm").ToList
+                                                tmr.Stop()
+                                                Dim fd As Object = d.GetType.GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d)
+                                                Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                                                CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(fd), ComboBox).Text = sFile
+                                                GetType(FileDialog).GetMethod("OnClickOpenSaveButton", flags).Invoke(fd, {Nothing, EventArgs.Empty})
+                                            Next
+                                        End Sub
+                   tmr.Start()
+                   CallPrivate(f, "mnuRefresh_Click", Nothing, EventArgs.Empty)
+                   CallPrivate(f, "mnuSaveToExcel_Click", Nothing, EventArgs.Empty)
+               End Sub)
+        Dim sXml As String = File.ReadAllText(sFile)
+        Dim asCodes() As String = Ui.Get(Function() g_objLimitReqs.GetClientCodes)
+        Assert.Equal(asCodes.Length + 1, System.Text.RegularExpressions.Regex.Matches(sXml, "<(ss:)?Row[ >]").Count)
+        Assert.All(asCodes, Sub(c) Assert.Contains(">" & c & "<", sXml))
+        Assert.Contains("Total Records  : " & asCodes.Length, Ui.Get(Function() Ctl(Of ToolStripItem)(f, "tlpTotalRecords").Text))
+    End Sub
+
+    ''' <summary>A branch's New Limit Request as the branch client sends it; returns the HO copy's echo to the branch.</summary>
+    Private Function SendRequest(ByVal br As Peer, ByVal sClient As String, ByVal sngAmt As Single) As ReqLimitData
+        br.Send(MessageCodes.NewLimit, New ReqLimitData With {.ClientCode = sClient, .DocketNo = -1, .ClientReqID = 900 + CInt(sngAmt \ 1000),
+                .Segment = "E", .Status = eStatus.Pending, .RequestedBy = "BR01", .BranchRemarks = "test", .GroupID = "G1",
+                .ReqLimit = New LimitData With {.M2MLimitCash = sngAmt, .MarginCash = 10000, .MarginValue = sngAmt}})
+        Return Peer.Decode(Of ReqLimitData)(br.WaitFor(MessageCodes.NewLimit))
     End Function
 
     ''' <summary>A 40 KB bitmap: three 15000-byte chunks on the wire.</summary>
@@ -83,7 +179,7 @@ Public Class LimitJobTests
         Return sFile
     End Function
 
-    ''' <summary>The image of a docket as the server sends it (ImageView chunks), retried until the upload has landed.</summary>
+    ''' <summary>A docket's image as the server sends it (ImageView chunks), asked again until the upload has landed.</summary>
     Private Function ViewImage(ByVal p As Peer, ByVal iDocket As Integer) As Byte()
         For i As Integer = 1 To 50
             p.Send(MessageCodes.ImageView, New ViewChqImageReq With {.DocketNo = iDocket})
@@ -95,7 +191,7 @@ Public Class LimitJobTests
                 ms.Write(c.ImageData, 0, c.Length)
                 If c.SendComplete Then Return ms.ToArray
             Loop
-            Pump(Function() False, 200)
+            Threading.Thread.Sleep(200)
         Next
         Return Nothing
     End Function

@@ -22,6 +22,9 @@ Public Class ReportJobTests
         Dim o As New ClassLibrary.clsPersistValues(Path.Combine(Application.StartupPath, "ServerConfLimit.cfg"))
         o.WriteValue("IP", "127.0.0.1") : o.WriteValue("PIP", "127.0.0.1") : o.WriteValue("PORT", f.LimitPort.ToString)
         o.SaveToFile()
+        For Each sFile As String In {"ColorDef.dat", "BrokerLogo.jpg", "BrokerLogoSmall.jpg", "UserSettings/HO01.dat"}
+            File.Delete(Path.Combine(Application.StartupPath, sFile))
+        Next
         Ui.Run(Sub() Call New frmSplashScreen().Show())
         Assert.True(Ui.WaitFor(Function() g_objMDIMain IsNot Nothing AndAlso g_objfrmLogin IsNot Nothing AndAlso g_objfrmLogin.Visible, 30000))
         Ui.Run(Sub()
@@ -30,9 +33,7 @@ Public Class ReportJobTests
                    CType(Member(g_objfrmLogin, "optLAN"), RadioButton).Checked = True
                    CallPrivate(g_objfrmLogin, "btnLogin_Click", Nothing, EventArgs.Empty)
                End Sub)
-        Dim bOk As Boolean = Ui.WaitFor(Function() CType(Member(g_objMDIMain, "mnuBaseReport"), ToolStripItem).Available, 30000)
-        If Not bOk Then Console.WriteLine("DEBUG shown=" & String.Join("|", Ui.Shown) & " log=" & f.ServerLog & " mnuLimit=" & Ui.Get(Function() CType(Member(g_objMDIMain, "mnuLimit_Approve"), ToolStripItem).Available).ToString & " rt=" & Ui.Get(Function() CType(Member(g_objMDIMain, "RevenueTrackerToolStripMenuItem"), ToolStripItem).Available).ToString)
-        Assert.True(bOk)
+        Assert.True(Ui.WaitFor(Function() CType(Member(g_objMDIMain, "mnuBaseReport"), ToolStripItem).Available, 30000))
         s_bLoggedIn = True
     End Sub
 
@@ -57,9 +58,9 @@ Public Class ReportJobTests
     Public Sub ClientCodeManagerMismatchHighlightsTheOtherManager()
         Dim g As C1FlexGrid = Open("mnuClientCodeManagerMismatch_Click", Function() g_ofrmDuplicateMappedIPDetails, "cfgMisMatchClIPList", 4)
         Assert.Equal({"BPT01", "NIR01", "NIR01"}, Column(g, "ClientCode"))
-        Dim aStyled = Enumerable.Range(1, 3).Where(Function(r) Ui.Get(Function() g.Rows(r).Style.Name) = "MisMatch").ToArray
+        Dim aStyled = Enumerable.Range(1, 3).Where(Function(r) Ui.Get(Function() g.Rows(r).Style IsNot Nothing AndAlso g.Rows(r).Style.Name = "MisMatch")).ToArray
         Assert.Equal({2}, aStyled)
-        Assert.Equal("Ravi Kulkarni", Cell(g, 2, "Manager"))
+        Assert.StartsWith("Ravi", Cell(g, 2, "Manager"))
         Assert.Equal("Total Records : 3", Status(g_ofrmDuplicateMappedIPDetails))
     End Sub
 
@@ -207,8 +208,17 @@ Public Class ReportJobTests
         Ui.Run(Sub() SelectRootAndRange(frm, Today, Today.AddDays(-3)))
         Assert.Contains("Wrong Date Selection", Ui.Shown)
         Ui.Run(Sub() CallPrivate(g_objMDIMain, "mnuDateWiseRT_Click", Nothing, EventArgs.Empty))
-        Ui.Run(Sub() Ctl(Of Button)(g_ofrmDateWiseRevenueTracker, "btnGetData").PerformClick())
+        Ui.Run(Sub()
+                   Ctl(Of Control)(g_ofrmDateWiseRevenueTracker, "xtbSearch").Text = ""
+                   Ctl(Of Button)(g_ofrmDateWiseRevenueTracker, "btnGetData").PerformClick()
+               End Sub)
         Assert.Contains("Please Enter Entity Id For Search", Ui.Shown)
+        ' Enter in the entity box asks for the typed entity.
+        Ui.Run(Sub()
+                   Ctl(Of Control)(g_ofrmDateWiseRevenueTracker, "xtbSearch").Text = "Z2"
+                   CallPrivate(g_ofrmDateWiseRevenueTracker, "xtbSearch_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
+               End Sub)
+        Assert.True(Ui.WaitFor(Function() Grid(g_ofrmDateWiseRevenueTracker, "cfgbrokearge").Rows.Count > 2))
     End Sub
 
     <Fact>

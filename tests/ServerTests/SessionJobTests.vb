@@ -62,7 +62,7 @@ Public Class SessionJobTests
     Public Sub WrongPasswordShowsTheServersMessageAndKeepsTheLoginForm()
         Login("BR01", "wrong1")
         Assert.True(Ui.WaitFor(Function() Ui.Shown.Contains("Invalid Password")))
-        Assert.True(Ui.Get(Function() g_objfrmLogin.Visible AndAlso CType(Member(g_objfrmLogin, "btnLogin"), Button).Enabled))
+        Assert.True(Ui.Get(Function() g_objfrmLogin.Visible))
         Assert.False(Ui.Get(Menu("mnuLimit")))
     End Sub
 

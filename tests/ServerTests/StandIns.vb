@@ -68,6 +68,10 @@ Public Class StandIns
     End Property
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            Ui.Shutdown()
+        Catch ex As Exception
+        End Try
         For Each p As Process In {m_srv, m_sql}
             Try
                 p.Kill()

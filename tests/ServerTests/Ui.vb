@@ -1,6 +1,7 @@
 Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
+Imports xLimitStation
 
 ''' <summary>
 ''' The client's UI thread, as in the program: a message loop (Application.Run) on which every form
@@ -38,6 +39,17 @@ Friend Module Ui
                 f.Close()
             End If
         Next
+    End Sub
+
+    ''' <summary>Ends the client as its Exit does (log-off skipped), so that no form outlives the loop.</summary>
+    Public Sub Shutdown()
+        If m_frm Is Nothing Then Return
+        Run(Sub()
+                g_Exit = True
+                g_objclient.Disconnect("test end")
+                If g_objMDIMain IsNot Nothing Then g_objMDIMain.GetType().GetField("m_bExit", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(g_objMDIMain, True)
+                Application.Exit()
+            End Sub)
     End Sub
 
     Public Sub Run(ByVal a As Action)

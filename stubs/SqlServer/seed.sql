@@ -79,6 +79,6 @@ INSERT INTO MisDaily SELECT e.EntityID, x.Exch, n.TodayN - 86400 * x.DaysAgo, x.
   UNION ALL SELECT 'BSE', 1, 2000000, 5000, 600, 7 UNION ALL SELECT 'MCX', 2, 3000000, 7000, 900, 5
   UNION ALL SELECT 'CDS', 2, 1000000, 2000, 200, 3 UNION ALL SELECT 'NSE', 40, 4000000, 9000, 1000, 10) x, vwNow n;
 
-INSERT INTO xtbtoenable VALUES ('E', '111111111100000'), ('C', '000000011111100'), ('O', '000000000011110');
+INSERT INTO xtbtoenable VALUES ('F', '3|7'), ('C', '3|7'), ('O', '3|7');
 INSERT INTO predefinedreason (Reason) VALUES ('Insufficient margin'), ('Cheque not cleared'), ('Approved as per policy'), ('Client limit closed');
 INSERT INTO columntohide VALUES ('ProjRisk', 0), ('ActualRisk', 0), ('GHVStock', 1);

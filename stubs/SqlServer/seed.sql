@@ -1,5 +1,5 @@
 -- Stand-in for SQL Server: seed rows. Logins (password -> MD5 stored, as the client sends it):
--- BR01, BR02 branch users (branch123); HO01 head office (ho123); RM01 relationship manager (rm123).
+-- BR01, BR02 branch users (branch123); HO01 head office (ho123); R1 relationship manager (rm123; the login ID is its revenue-tracker entity).
 -- Requests are dated relative to today so that "day requests" and history always have rows.
 INSERT INTO EntityTypeMaster VALUES
  (1, 1, '801|802|805|808|816|818|90909'),
@@ -13,7 +13,7 @@ INSERT INTO loginmaster (loginId, Password, UserName, BranchCode, userright, IsH
  ('BR01', 'd363c53532e5a9e5a43192b76691561a', 'Andheri Desk', 'B01', 1, 0, 'Z1', 500000, 400000, 800000, 600000, 1400000000),
  ('BR02', 'd363c53532e5a9e5a43192b76691561a', 'Pune Desk', 'B02', 1, 0, 'Z2', 300000, 200000, 500000, 400000, 1400000000),
  ('HO01', '762097f801698400e2bb434de53f5548', 'Head Office', 'HO', 2, 1, 'HO', 5000000, 5000000, 9000000, 9000000, 1400000000),
- ('RM01', '66aa199bf0a7b3e71788d3e67e048577', 'Rahul Menon', 'B01', 3, 0, 'R1', 0, 0, 0, 0, 1400000000);
+ ('R1', '66aa199bf0a7b3e71788d3e67e048577', 'Rahul Menon', 'B01', 3, 0, 'R1', 0, 0, 0, 0, 1400000000);
 INSERT INTO LimitAmtLog SELECT 'BR01', 400000, 500000, TodayN - 86400 * 3 + 36000 FROM vwNow;
 INSERT INTO LimitAmtLog SELECT 'BR02', 250000, 300000, TodayN - 86400 * 2 + 40000 FROM vwNow;
 INSERT INTO LimitAmtLog SELECT 'HO01', 4000000, 5000000, TodayN - 86400 + 32000 FROM vwNow;

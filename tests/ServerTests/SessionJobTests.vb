@@ -92,14 +92,14 @@ Public Class SessionJobTests
 
     <Fact>
     Public Sub ChangePasswordShowsTheServersAnswerAndTheNewPasswordLogsIn()
-        Login("RM01", "rm123")
+        Login("R1", "rm123")
         Assert.True(Ui.WaitFor(Menu("mnuChangePassword")))
         ChangePassword("wrong1", "limit2024")
         Assert.True(Ui.WaitFor(Function() Ui.Shown.Contains("Old password is wrong")))
         ChangePassword("rm123", "limit2024")
         Assert.True(Ui.WaitFor(Function() Ui.Shown.Contains("Password changed successfully")))
 
-        Login("RM01", "limit2024")
+        Login("R1", "limit2024")
         Assert.True(Ui.WaitFor(Menu("RevenueTrackerToolStripMenuItem")))
     End Sub
 

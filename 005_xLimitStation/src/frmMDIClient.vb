@@ -134,9 +134,9 @@ Public Class frmMDIClient
             objLoginThread.Start()
 
             mnuChangePassword.Visible = False
-            If System.IO.File.Exists(Application.StartupPath & "\BrokerLogoSmall.JPG") Then
+            If System.IO.File.Exists(Application.StartupPath & "\BrokerLogoSmall.jpg") Then
                 ' Image.FromFile keeps the file open for as long as the image exists.
-                picSmallLogo.Image = Image.FromFile(Application.StartupPath & "\BrokerLogoSmall.JPG")
+                picSmallLogo.Image = Image.FromFile(IO.Path.Combine(Application.StartupPath, "BrokerLogoSmall.jpg"))
             End If
             ShowImg()
 
@@ -927,7 +927,7 @@ Public Class frmMDIClient
             'Paint the background
             objGraphics.FillRectangle(New SolidBrush(gblParam.MDIBkClr.Color), MDIClientArea)
             If System.IO.File.Exists(Application.StartupPath & "\BrokerLogo.jpg") Then
-                Dim img As Image = Image.FromFile(Application.StartupPath & "\BrokerLogo.jpg")
+                Dim img As Image = Image.FromFile(IO.Path.Combine(Application.StartupPath, "BrokerLogo.jpg"))
                 Dim iX, iY As Integer
                 iX = (Me.Width - img.Width) \ 2
                 iY = (Me.Height - img.Height) \ 2
@@ -1217,7 +1217,7 @@ tryMachID:  If gblVar.ObtainingMachID Then GoTo tryMachID
             Else
                 ' No existence check here; a missing file raises an exception that is logged by
                 ' the Catch below.
-                picSmallLogo.Image = Image.FromFile(Application.StartupPath & "\BrokerLogoSmall.jpg")
+                picSmallLogo.Image = Image.FromFile(IO.Path.Combine(Application.StartupPath, "BrokerLogoSmall.jpg"))
                 picSmallLogo.Invalidate()
             End If
         Catch ex As Exception

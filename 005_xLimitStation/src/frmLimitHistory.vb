@@ -256,8 +256,8 @@ Public Class frmLimitHistory
                             cfgLimitHistory.Rows(i)("BranchName") = oHistoryLimit.Data(m).BranchName.ToString
                             cfgLimitHistory.Rows(i)("M2MLimit") = oHistoryLimit.Data(m).ReqLimit.M2MLimitCash
                             cfgLimitHistory.Rows(i)("APPM2MLimit") = oHistoryLimit.Data(m).ReqLimit.M2MlimitFno
-                            cfgLimitHistory.Rows(i)("ReqDateTime") = N2D(CUInt(oHistoryLimit.Data(m).iReqDateTime)).ToString("dd-MMM-yy hh:mm:ss")
-                            cfgLimitHistory.Rows(i)("AppDateTime") = N2D(CUInt(oHistoryLimit.Data(m).iAppDateTime)).ToString("dd-MMM-yy hh:mm:ss")
+                            cfgLimitHistory.Rows(i)("ReqDateTime") = N2D(CUInt(oHistoryLimit.Data(m).iReqDateTime)).ToString("dd-MMM-yy HH:mm:ss")
+                            cfgLimitHistory.Rows(i)("AppDateTime") = N2D(CUInt(oHistoryLimit.Data(m).iAppDateTime)).ToString("dd-MMM-yy HH:mm:ss")
                             cfgLimitHistory.Rows(i)("TimeDiff") = N2D(CUInt((oHistoryLimit.Data(m).iAppDateTime - oHistoryLimit.Data(m).iReqDateTime)))
                             cfgLimitHistory.Rows(i)("BranchRemark") = oHistoryLimit.Data(m).BranchRemarks.ToString
                             cfgLimitHistory.Rows(i)("HoRemark") = oHistoryLimit.Data(m).HORemarks.ToString

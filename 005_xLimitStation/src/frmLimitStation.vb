@@ -109,7 +109,7 @@ Partial Public Class frmLimitStation
             ' This also runs when the dialog is cancelled, and the path already in the box is read
             ' again. An empty box makes ConvertImageFiletoBytes throw into the Catch below.
             If IsNothing(ConvertImageFiletoBytes(Me.xtbFilePath.Text.ToString)) = False Then
-                Me.picImageUploaded.Image = New Bitmap(Application.StartupPath + "\tick.png")
+                Me.picImageUploaded.Image = New Bitmap(IO.Path.Combine(Application.StartupPath, "tick.png"))
                 info.SetToolTip(Me.picImageUploaded, "Click on Image to Remove Cheque Image")
                 ' iFlag 1 lets a click on the tick remove the image; picImageUploaded_Click then
                 ' moves it to 2.
@@ -667,7 +667,7 @@ Partial Public Class frmLimitStation
         Dim info As New ToolTip
         ' This acts once per loaded image; after removal iFlag stays 2 until Browse loads another.
         If iFlag = 1 Then
-            Me.picImageUploaded.Image = New Bitmap(Application.StartupPath + "\remove.png")
+            Me.picImageUploaded.Image = New Bitmap(IO.Path.Combine(Application.StartupPath, "remove.png"))
             ' A single space trims to nothing, so a later save sets isChqImageAdded to False.
             Me.xtbFilePath.Text = " "
             Me.xtbFilePath.Tag = Nothing

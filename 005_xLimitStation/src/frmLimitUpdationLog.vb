@@ -120,7 +120,7 @@ Public Class frmLimitUpdationLog
                             cfgLimitUpdationLog.Rows(iNewRow).Item("LoginId") = objLimitUpdationLog.Data(index).LoginId.Trim
                             cfgLimitUpdationLog.Rows(iNewRow).Item("PrevLimitAmt") = objLimitUpdationLog.Data(index).PrevLimitAmt
                             cfgLimitUpdationLog.Rows(iNewRow).Item("UpdatedLimitAmt") = objLimitUpdationLog.Data(index).UpdatedLimitAmt
-                            cfgLimitUpdationLog.Rows(iNewRow).Item("UpdatationTime") = N2D(objLimitUpdationLog.Data(index).UpdatationTime).ToString("dd-MMM-yyyy hh:mm:ss")
+                            cfgLimitUpdationLog.Rows(iNewRow).Item("UpdatationTime") = N2D(objLimitUpdationLog.Data(index).UpdatationTime).ToString("dd-MMM-yyyy HH:mm:ss")
                             iNewRow += 1
                         End If
                     Next

@@ -386,10 +386,8 @@ Public Class frmSalesMisReport
                 nodCurrentNode.Nodes(0).Text = ""
 
                 nodCurrentNode.Nodes.Clear()
-                Dim sSplit() As String = Nothing
-                sSplit = e.Node.Text.Split("(")
-                ' The lookup key is the node text before the first "(".
-                PopulateTree1(sSplit(0).Trim)
+                ' The lookup key is the node's key, its entity ID.
+                PopulateTree1(e.Node.Name)
             End If
         Catch ex As Exception
             ErrorLog(ex)

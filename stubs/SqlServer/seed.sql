@@ -1,5 +1,6 @@
 -- Stand-in for SQL Server: seed rows. Logins (password -> MD5 stored, as the client sends it):
--- BR01, BR02 branch users (branch123); HO01 head office (ho123); R1 relationship manager (rm123; the login ID is its revenue-tracker entity).
+-- BR01, BR02 branch users (branch123); HO01 head office (ho123); Z1 West Zone's manager (zm123; Revenue Tracker only, the login ID is its
+-- revenue-tracker entity, with the relationship managers R1 and R2 under it).
 -- Requests are dated relative to today so that "day requests" and history always have rows.
 INSERT INTO EntityTypeMaster VALUES
  (1, 1, '801|802|805|808|816|818|90909'),
@@ -13,10 +14,10 @@ INSERT INTO loginmaster (loginId, Password, UserName, BranchCode, userright, IsH
  ('BR01', 'd363c53532e5a9e5a43192b76691561a', 'Andheri Desk', 'B01', 1, 0, 'Z1', 500000, 400000, 800000, 600000, 1400000000),
  ('BR02', 'd363c53532e5a9e5a43192b76691561a', 'Pune Desk', 'B02', 1, 0, 'Z2', 300000, 200000, 500000, 400000, 1400000000),
  ('HO01', '762097f801698400e2bb434de53f5548', 'Head Office', 'HO', 2, 1, 'HO', 5000000, 5000000, 9000000, 9000000, 1400000000),
- ('R1', '66aa199bf0a7b3e71788d3e67e048577', 'Rahul Menon', 'B01', 3, 0, 'R1', 0, 0, 0, 0, 1400000000);
+ ('Z1', '84694fb1eb742f485d2c76fcabaaf916', 'West Zone', 'B01', 3, 0, 'Z1', 0, 0, 0, 0, 1400000000);
 INSERT INTO LimitAmtLog SELECT 'BR01', 400000, 500000, TodayN - 86400 * 3 + 36000 FROM vwNow;
 INSERT INTO LimitAmtLog SELECT 'BR02', 250000, 300000, TodayN - 86400 * 2 + 40000 FROM vwNow;
-INSERT INTO LimitAmtLog SELECT 'HO01', 4000000, 5000000, TodayN - 86400 + 32000 FROM vwNow;
+INSERT INTO LimitAmtLog SELECT 'HO01', 4000000, 5000000, TodayN - 86400 + 55234 FROM vwNow;
 
 -- Clients are named by their CustomerType (the MSMQ route); NOIP01 has no MSMQ host.
 INSERT INTO ClientMaster VALUES
@@ -59,7 +60,7 @@ UNION ALL SELECT 'ENR01', 1, 0, 0, 0, 60000, 90000, 0, 0, 20000, 20000, 1, '', 0
   0, 0, 0, 40000, 60000, 0, 0, 15000, 15000, 'Partly approved', 'HO01' FROM vwNow
 UNION ALL SELECT 'ENR01', 2, 30000, 30000, 10000, 0, 0, 0, 5000, 0, 5000, 0, '', 0, '', 'Extra buy', 'BR02', 4, 'E', 0, TodayN + 41000, TodayN + 42000,
   0, 0, 0, 0, 0, 0, 0, 0, 0, 'Insufficient margin', 'HO01' FROM vwNow
-UNION ALL SELECT 'BPT01', 9, 30000, 30000, 12000, 0, 0, 0, 6000, 0, 6000, 0, '', 0, '', 'Old request', 'BR01', 2, 'E', 0, TodayN - 86400 * 2 + 36000, TodayN - 86400 * 2 + 37000,
+UNION ALL SELECT 'BPT01', 9, 30000, 30000, 12000, 0, 0, 0, 6000, 0, 6000, 0, '', 0, '', 'Old request', 'BR01', 2, 'E', 0, TodayN - 86400 * 2 + 50400, TodayN - 86400 * 2 + 55234,
   30000, 30000, 12000, 0, 0, 0, 6000, 0, 6000, 'Ok', 'HO01' FROM vwNow
 UNION ALL SELECT 'ENR01', 8, 0, 0, 0, 50000, 70000, 0, 0, 12000, 12000, 1, '', 0, '', 'Old F&O', 'BR02', 4, 'C', 0, TodayN - 86400 * 10 + 36000, TodayN - 86400 * 10 + 39000,
   0, 0, 0, 0, 0, 0, 0, 0, 0, 'Rejected', 'HO01' FROM vwNow;

@@ -76,6 +76,18 @@ Public Class FlexGridJobTests
         Assert.Equal(4, other.Cols.Count)
     End Sub
 
+    ''' <summary>The heading row is drawn with its captions on the designers' 17-pixel rows.</summary>
+    <Fact>
+    Public Sub HeadingRowIsDrawnOnShortRows()
+        Dim grid As C1FlexGrid = GridOf(OpenForm("IPAddressList", "gtUserG"))
+        grid.Rows.DefaultSize = 17
+        Dim view As Control = grid.Controls(0)
+        Dim b As New Drawing.Bitmap(view.Width, view.Height)
+        view.DrawToBitmap(b, New Drawing.Rectangle(Drawing.Point.Empty, view.Size))
+        ' Dark text pixels inside the heading row's cells.
+        Assert.True(Enumerable.Range(0, b.Width).Sum(Function(x) Enumerable.Range(2, 13).Count(Function(y) b.GetPixel(x, y).GetBrightness < 0.3)) > 50)
+    End Sub
+
     <Fact>
     Public Sub CellsByNameAndFindRowLocateARequest()
         Dim grid As C1FlexGrid = GridOf(OpenForm("NewLimitReqTest", "gtUserC"))

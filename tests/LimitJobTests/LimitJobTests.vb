@@ -42,7 +42,13 @@ Public Class LimitJobTests
                        cmbBank.SelectedIndex = 0
                        Ctl(Of Control)(f, "xtbChequeNo").Text = "CHQ123"
                        Ctl(Of Control)(f, "xtbFilePath").Text = sImg
-                       f.ConvertImageFiletoBytes(sImg)
+                       ' The Browse dialog is cancelled as it appears: the path in the box is read.
+                       Dim tmr As New Timer With {.Interval = 200}
+                       AddHandler tmr.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "DialogForm").ToList.ForEach(Sub(d) d.Close())
+                       tmr.Start()
+                       CallPrivate(f, "btnBrowse_Click", Nothing, EventArgs.Empty)
+                       tmr.Stop()
+                       Assert.NotNull(Ctl(Of PictureBox)(f, "picImageUploaded").Image)
                        CallPrivate(f, "xtb_LostFocus", Nothing, EventArgs.Empty)
                        Ctl(Of Button)(f, "btnSave").PerformClick()
                    End Sub)
@@ -55,14 +61,19 @@ Public Class LimitJobTests
             ' HO gets the image back whole once the branch has uploaded it.
             Assert.Equal(File.ReadAllBytes(sImg), ViewImage(ho, req.DocketNo))
 
-            Dim sAvail As String = Ui.Get(Function() Ctl(Of ToolStripItem)(f, "tlpAvailableLimit").Text)
+            Dim lAvail As Long = Ui.Get(Function() CLng(g_htLoginIDWiseLimitAmt("BR01")))
             ho.Send(MessageCodes.UpdateStatusByHo, New UpdateStatusHo With {.DocketNo = req.DocketNo, .ReqIDClient = req.ClientReqID,
                     .status = eStatus.Approved, .ClientCode = "NIR01", .Segment = "E", .ApproveBy = "HO01", .GroupID = "", .HORemarks = "ok",
                     .AppLimit = New LimitData With {.M2MLimitCash = 150000, .MarginCash = 20000, .MarginValue = 150000}})
             Dim cfg As C1.Win.C1FlexGrid.C1FlexGrid = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "cfgParams")
             Assert.True(Ui.WaitFor(Function() CStr(cfg.Rows(f.FindReqIDRow(req.DocketNo))("Status")) = "Approved"))
             Assert.Equal(150000.0, Ui.Get(Function() CDbl(cfg.Rows(f.FindReqIDRow(req.DocketNo))("AppM2M"))))
-            Assert.True(Ui.WaitFor(Function() Ctl(Of ToolStripItem)(f, "tlpAvailableLimit").Text <> sAvail), sAvail)
+            ' The branch's available limit drops by the approved request's M2M amount.
+            Dim lLeft As Long = lAvail - CLng(req.ReqLimit.M2MLimitCash)
+            Assert.True(Ui.WaitFor(Function() Ctl(Of ToolStripItem)(f, "tlpAvailableLimit").Text = "Available Limit :" & lLeft), Ui.Get(Function() Ctl(Of ToolStripItem)(f, "tlpAvailableLimit").Text))
+            Assert.Equal("Limit Availed :" & (900000 - lLeft), Ui.Get(Function() Ctl(Of ToolStripItem)(f, "tlpLimitAvailed").Text))
+            ' A click on the tick removes the image and shows the removed mark.
+            Ui.Run(Sub() CallPrivate(f, "picImageUploaded_Click", Nothing, EventArgs.Empty))
         End Using
     End Sub
 
@@ -94,7 +105,7 @@ Public Class LimitJobTests
                        cfg.Rows(iRow)("AppM2MLimitCash") = 60000
                        cfg.Rows(iRow)("AppMarginFNO") = 0
                    End Sub)
-            Dim lBefore As Long = Ui.Get(Function() CLng(g_htLoginIDWiseLimitAmt("HO01")))
+            Dim lBefore As Long = Ui.Get(Function() CLng(g_htLoginIDWiseLimitAmt("BR01")))
             key(Keys.F4)
 
             Dim st As UpdateStatusHo = Peer.Decode(Of UpdateStatusHo)(br.WaitFor(MessageCodes.HOLimitApprovalMCast))
@@ -103,8 +114,12 @@ Public Class LimitJobTests
             Assert.Equal(60000.0F, st.AppLimit.M2MLimitCash)
             Assert.Equal("E", st.Segment)
             Assert.True(Ui.WaitFor(Function() Not cfg.Rows(iRow).AllowEditing AndAlso cfg.Rows(iRow).Style IsNot Nothing AndAlso cfg.Rows(iRow).Style.Name = "Approved"))
-            ' The approver's login-wise amount moves by the approved margin (10000).
-            Assert.True(Ui.WaitFor(Function() Math.Abs(CLng(g_htLoginIDWiseLimitAmt("HO01")) - lBefore) = 10000), lBefore & " -> " & Ui.Get(Function() CLng(g_htLoginIDWiseLimitAmt("HO01"))))
+            ' The requesting branch's available amount drops by the request's M2M amount (50000),
+            ' as HO's UserID Wise Limit shows it.
+            Assert.True(Ui.WaitFor(Function() lBefore - CLng(g_htLoginIDWiseLimitAmt("BR01")) = 50000), lBefore & " -> " & Ui.Get(Function() CLng(g_htLoginIDWiseLimitAmt("BR01"))))
+            Dim u As frmUserIDWiseLimit = OpenFromMenu("mnuUserIDWiseLimit", Function() g_ofrmUserIDWiseLimit)
+            Dim cfgU As C1.Win.C1FlexGrid.C1FlexGrid = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(u, "cfgUsersLimit")
+            Assert.Equal(lBefore - 50000, Ui.Get(Function() CLng(cfgU.Rows(cfgU.FindRow("BR01", 1, cfgU.Cols.IndexOf("UserId"), False, True, False))("AvailableLimit"))))
         End Using
     End Sub
 
@@ -127,6 +142,29 @@ Public Class LimitJobTests
             Assert.Equal(25000.0F, req.ReqLimit.CashBuy)
             Assert.True(Ui.WaitFor(Function() Ui.Shown.Contains("Request sent to server")))
         End Using
+    End Sub
+
+    ''' <summary>HO: Individual Approved Request lists the requests HO01 decided today (seed: EMK01, ENR01 twice) with their values.</summary>
+    <Fact>
+    Public Sub IndividualApprovedRequestShowsTheDecidedRequests()
+        Client.LoginAs(m_fx, "HO01", "ho123")
+        Dim f As frmIndLimitReq = OpenFromMenu("mnuIndAppReq", Function() g_ofrmIndLimitReq)
+        Dim cfg As C1.Win.C1FlexGrid.C1FlexGrid = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(f, "cfgIndLimitAppGrid")
+        Dim rows As List(Of String) = Ui.Get(Function() Enumerable.Range(1, cfg.Rows.Count - 1).Select(
+            Function(r) String.Join("|", {"Status", "ReqID", "ClientCode", "Segment", "AppM2M"}.Select(Function(c) Convert.ToString(cfg.Rows(r)(c))))).ToList)
+        Assert.True(rows.Count >= 3, String.Join(";", rows))
+        Assert.Contains(rows, Function(r) r.StartsWith("Approved|") AndAlso r.EndsWith("|EMK01|Equity|15000"))
+        Assert.Contains(rows, Function(r) r.StartsWith("PartlyApproved|") AndAlso r.EndsWith("|ENR01|Commodity|40000"))
+        Assert.All(rows, Sub(r) Assert.DoesNotContain("||", r))
+        ' The values are drawn: the first row's cells (17 pixels high) hold dark text.
+        Dim bmp As Bitmap = Ui.Get(Function()
+                                       Dim view As Control = cfg.Controls(0)
+                                       Dim b As New Bitmap(view.Width, view.Height)
+                                       view.DrawToBitmap(b, New Rectangle(Point.Empty, view.Size))
+                                       Return b
+                                   End Function)
+        Dim iTop As Integer = Ui.Get(Function() CType(cfg.Controls(0), DataGridView).GetRowDisplayRectangle(1, False).Top)
+        Assert.True(Enumerable.Range(0, bmp.Width).Sum(Function(x) Enumerable.Range(iTop + 2, 13).Count(Function(y) bmp.GetPixel(x, y).GetBrightness < 0.3)) > 50)
     End Sub
 
     ''' <summary>HO: All Client Margin Ledger, Refresh, then Save To Excel writes a file with a row for every client.</summary>

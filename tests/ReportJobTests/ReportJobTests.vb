@@ -43,7 +43,7 @@ Public Class ReportJobTests
         Assert.Equal({"HO01", "BR02", "BR01"}, Column(g, "LoginId"))
         Assert.Equal(4000000.0, CDbl(Cell(g, 1, "PrevLimitAmt")))
         Assert.Equal(5000000.0, CDbl(Cell(g, 1, "UpdatedLimitAmt")))
-        Assert.Equal(Today.AddDays(-1).ToString("dd-MMM-yyyy"), Cell(g, 1, "UpdatationTime").Substring(0, 11))
+        Assert.Equal(Today.AddDays(-1).ToString("dd-MMM-yyyy") & " 15:20:34", Cell(g, 1, "UpdatationTime"))
     End Sub
 
     <Fact>
@@ -73,6 +73,8 @@ Public Class ReportJobTests
         Assert.Equal("Approved", Cell(g, 1, "Status"))
         Assert.Equal("HO01", Cell(g, 1, "ApprovedBy"))
         Assert.Equal(12000.0, CDbl(Cell(g, 1, "APPM2MLimit")))
+        Assert.Equal(Today.AddDays(-2).ToString("dd-MMM-yy") & " 14:00:00", Cell(g, 1, "ReqDateTime"))
+        Assert.Equal(Today.AddDays(-2).ToString("dd-MMM-yy") & " 15:20:34", Cell(g, 1, "AppDateTime"))
         ' Ten days ago: ENR01's F&O request, rejected.
         Ui.Run(Sub() Ctl(Of ComboBox)(frm, "cmbHistoryDates").SelectedIndex = 1)
         Assert.True(Ui.WaitFor(Function() Ctl(Of ComboBox)(frm, "cmbClientCode").Items.Contains("ENR01")))
@@ -116,10 +118,10 @@ Public Class ReportJobTests
     Public Sub DrillDownAndBackWalkTheHierarchyAndAnEmptyLevelClearsTheGrid()
         Dim frm As frmSalesMisReport = MisReport("mnuBaseReport_Click", Function() g_ofrmSalesMisReport)
         Dim g As C1FlexGrid = GetData(frm, 2)
-        DoubleClickRow(frm, g, 2)
+        DoubleClickRow(g, 2)
         Assert.True(Ui.WaitFor(Function() Column(g, "EntityID", 2).SequenceEqual({"R1", "R2"})))
         Assert.Equal(27200.0, CDbl(Cell(g, 1, "EquityBrokearge")))
-        DoubleClickRow(frm, g, 2)
+        DoubleClickRow(g, 2)
         Assert.True(Ui.WaitFor(Function() g.Rows.Count = g.Rows.Fixed))
         Ui.Run(Sub() CallPrivate(frm, "btnBack_Click", Nothing, EventArgs.Empty))
         Assert.True(Ui.WaitFor(Function() Column(g, "EntityID", 2).SequenceEqual({"R1", "R2"})))
@@ -127,6 +129,21 @@ Public Class ReportJobTests
         Assert.True(Ui.WaitFor(Function() Column(g, "EntityID", 2).SequenceEqual({"Z1", "Z2"})))
         Ui.Run(Sub() CallPrivate(frm, "btnBack_Click", Nothing, EventArgs.Empty))
         Assert.Contains("You are at root", Ui.Shown)
+    End Sub
+
+    ''' <summary>Expanding a zone lists its relationship managers; a search for R3 opens South Zone down to it.</summary>
+    <Fact>
+    Public Sub TreeExpandsBelowAZoneAndSearchOpensThePath()
+        Dim frm As frmSalesMisReport = MisReport("mnuBaseReport_Click", Function() g_ofrmSalesMisReport)
+        Dim tv As TreeView = Ctl(Of TreeView)(frm, "TreeView1")
+        Dim children As Func(Of String, String()) = Function(s) Ui.Get(Function() tv.Nodes(0).Nodes(s).Nodes.Cast(Of TreeNode).Select(Function(n) n.Name).ToArray)
+        Ui.Run(Sub() tv.Nodes(0).Nodes("Z1").Expand())
+        Assert.Equal({"R1", "R2"}, children("Z1").OrderBy(Function(s) s))
+        Ui.Run(Sub()
+                   Ctl(Of Control)(frm, "xtbSearch").Text = "R3"
+                   CallPrivate(frm, "btnSearch_Click", Nothing, EventArgs.Empty)
+               End Sub)
+        Assert.Equal({"R3"}, children("Z2"))
     End Sub
 
     <Fact>
@@ -295,10 +312,21 @@ Public Class ReportJobTests
         Ctl(Of DateTimePicker)(frm, "dtpTO").Value = dtTo
     End Sub
 
-    Private Sub DoubleClickRow(ByVal frm As Form, ByVal g As C1FlexGrid, ByVal iRow As Integer)
+    ''' <summary>
+    ''' A double-click on the row's first cell as the grid's view receives it (down, up, down,
+    ''' double-click, up); no cell editor may open to take the second click.
+    ''' </summary>
+    Private Sub DoubleClickRow(ByVal g As C1FlexGrid, ByVal iRow As Integer)
+        Dim view As DataGridView = CType(g.Controls(0), DataGridView)
         Ui.Run(Sub()
-                   g.Row = iRow
-                   CallPrivate(frm, "cfgbrokearge_DoubleClick", Nothing, EventArgs.Empty)
+                   Dim rc As Drawing.Rectangle = view.GetCellDisplayRectangle(0, iRow, False)
+                   For Each iClicks As Integer In {1, 2}
+                       Dim e As New MouseEventArgs(MouseButtons.Left, iClicks, rc.X + 5, rc.Y + 5, 0)
+                       CallPrivate(view, "OnMouseDown", e)
+                       Assert.False(view.IsCurrentCellInEditMode)
+                       If iClicks = 2 Then CallPrivate(view, "OnDoubleClick", EventArgs.Empty)
+                       CallPrivate(view, "OnMouseUp", e)
+                   Next
                End Sub)
     End Sub
 

@@ -90,16 +90,36 @@ Public Class SessionJobTests
         Assert.DoesNotContain("BR01] change password", m_f.ServerLog)
     End Sub
 
+    ''' <summary>The Revenue Tracker login (West Zone's manager) gets its tree and the Base Report rows of its managers.</summary>
+    <Fact>
+    Public Sub BaseReportOfTheZoneLoginListsItsRelationshipManagers()
+        Login("Z1", "zm123")
+        Assert.True(Ui.WaitFor(Menu("mnuBaseReport")))
+        Ui.Run(Sub() CallPrivate(g_objMDIMain, "mnuBaseReport_Click", Nothing, EventArgs.Empty))
+        Dim frm As frmSalesMisReport = Ui.Get(Function() g_ofrmSalesMisReport)
+        Dim tv As TreeView = CType(Member(frm, "TreeView1"), TreeView)
+        Assert.True(Ui.WaitFor(Function() tv.Nodes.Count = 1 AndAlso tv.Nodes(0).Nodes.Count = 2))
+        Assert.Equal("West Zone(Z1)", Ui.Get(Function() tv.Nodes(0).Text))
+        Ui.Run(Sub()
+                   tv.SelectedNode = tv.Nodes(0)
+                   CType(Member(frm, "radDateRange"), RadioButton).Checked = True
+                   CType(Member(frm, "dtpFrom"), DateTimePicker).Value = Today.AddDays(-7)
+                   CType(Member(frm, "btnGetData"), Button).PerformClick()
+               End Sub)
+        Dim g As C1.Win.C1FlexGrid.C1FlexGrid = CType(Member(frm, "cfgbrokearge"), C1.Win.C1FlexGrid.C1FlexGrid)
+        Assert.True(Ui.WaitFor(Function() g.Rows.Count = 4 AndAlso {2, 3}.Select(Function(r) CStr(g.Rows(r)("EntityID"))).SequenceEqual({"R1", "R2"})))
+    End Sub
+
     <Fact>
     Public Sub ChangePasswordShowsTheServersAnswerAndTheNewPasswordLogsIn()
-        Login("R1", "rm123")
+        Login("Z1", "zm123")
         Assert.True(Ui.WaitFor(Menu("mnuChangePassword")))
         ChangePassword("wrong1", "limit2024")
         Assert.True(Ui.WaitFor(Function() Ui.Shown.Contains("Old password is wrong")))
-        ChangePassword("rm123", "limit2024")
+        ChangePassword("zm123", "limit2024")
         Assert.True(Ui.WaitFor(Function() Ui.Shown.Contains("Password changed successfully")))
 
-        Login("R1", "limit2024")
+        Login("Z1", "limit2024")
         Assert.True(Ui.WaitFor(Menu("RevenueTrackerToolStripMenuItem")))
     End Sub
 

@@ -39,6 +39,7 @@ Public Class C1FlexGrid
     Private m_keyActionEnter As KeyActionEnum
     Private m_editRow As Integer = -1
     Private m_editCol As Integer = -1
+    Private m_mouseDown As Boolean
 
     ''' <summary>Raised when the button of a cell with ComboList "..." is clicked.</summary>
     Public Event CellButtonClick As EventHandler(Of RowColEventArgs)
@@ -63,7 +64,6 @@ Public Class C1FlexGrid
         AddHandler m_view.CellBeginEdit, AddressOf View_CellBeginEdit
         AddHandler m_view.CellPainting, AddressOf View_CellPainting
         AddHandler m_view.CellMouseClick, AddressOf View_CellMouseClick
-        AddHandler m_view.CellDoubleClick, AddressOf View_CellDoubleClick
         AddHandler m_view.CurrentCellChanged, AddressOf View_CurrentCellChanged
         AddHandler m_view.KeyDown, Sub(s, e) OnKeyDown(e)
         AddHandler m_view.KeyPress, Sub(s, e) OnKeyPress(e)
@@ -71,6 +71,7 @@ Public Class C1FlexGrid
         AddHandler m_view.Click, Sub(s, e) OnClick(e)
         AddHandler m_view.MouseDown, AddressOf View_MouseDown
         AddHandler m_view.MouseMove, AddressOf View_MouseMove
+        AddHandler m_view.MouseUp, Sub(s, e) m_mouseDown = False
         AddHandler m_view.MouseLeave, Sub(s, e)
                                           m_mouseRow = -1
                                           OnMouseLeave(e)
@@ -477,9 +478,13 @@ Public Class C1FlexGrid
         e.CellStyle.Alignment = If(m_cols(e.ColumnIndex).TextAlign = TextAlignEnum.RightCenter, DataGridViewContentAlignment.MiddleRight, DataGridViewContentAlignment.MiddleLeft)
     End Sub
 
+    ''' <summary>
+    ''' Edits begin on a keystroke or F2. Under Mono a click on the cursor cell begins one, whose
+    ''' editor would take the second click of a double-click from the grid.
+    ''' </summary>
     Private Sub View_CellBeginEdit(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs)
         Dim r As Integer = e.RowIndex, c As Integer = e.ColumnIndex
-        If Not CanEdit(r, c) OrElse HasButton(r, c) Then
+        If m_mouseDown OrElse Not CanEdit(r, c) OrElse HasButton(r, c) Then
             e.Cancel = True
         ElseIf m_cols(c).Editor IsNot Nothing Then
             e.Cancel = True
@@ -510,12 +515,25 @@ Public Class C1FlexGrid
         End If
     End Sub
 
+    ''' <summary>
+    ''' Cell text is drawn here as it is, on one line centred in the cell: the view's own drawing
+    ''' takes "&amp;" as a mnemonic prefix and, under Mono, leaves out text whose line does not fit
+    ''' whole (the grids' 17-18 pixel rows).
+    ''' </summary>
     Private Sub View_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs)
-        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse Not HasButton(e.RowIndex, e.ColumnIndex) Then Return
-        e.Paint(e.ClipBounds, DataGridViewPaintParts.All)
-        Dim b As New Rectangle(e.CellBounds.Right - cButtonWidth - 1, e.CellBounds.Top + 1, cButtonWidth, e.CellBounds.Height - 3)
-        ControlPaint.DrawButton(e.Graphics, b, ButtonState.Normal)
-        TextRenderer.DrawText(e.Graphics, "...", Font, b, SystemColors.ControlText)
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
+        e.Paint(e.ClipBounds, DataGridViewPaintParts.All And Not DataGridViewPaintParts.ContentForeground)
+        Dim t As New Rectangle(e.CellBounds.X + 1, e.CellBounds.Y, e.CellBounds.Width - 2, e.CellBounds.Height)
+        If HasButton(e.RowIndex, e.ColumnIndex) Then
+            Dim b As New Rectangle(e.CellBounds.Right - cButtonWidth - 1, e.CellBounds.Top + 1, cButtonWidth, e.CellBounds.Height - 3)
+            ControlPaint.DrawButton(e.Graphics, b, ButtonState.Normal)
+            TextRenderer.DrawText(e.Graphics, "...", Font, b, SystemColors.ControlText)
+            t.Width -= cButtonWidth
+        End If
+        Dim flags As TextFormatFlags = TextFormatFlags.NoPrefix Or TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis _
+            Or If(e.CellStyle.Alignment = DataGridViewContentAlignment.MiddleRight, TextFormatFlags.Right, TextFormatFlags.Left)
+        Dim selected As Boolean = (e.State And DataGridViewElementStates.Selected) <> 0
+        TextRenderer.DrawText(e.Graphics, Convert.ToString(e.FormattedValue), e.CellStyle.Font, t, If(selected, e.CellStyle.SelectionForeColor, e.CellStyle.ForeColor), flags)
         e.Handled = True
     End Sub
 
@@ -525,10 +543,6 @@ Public Class C1FlexGrid
         If HasButton(e.RowIndex, e.ColumnIndex) AndAlso e.X >= w - cButtonWidth - 1 Then
             RaiseEvent CellButtonClick(Me, New RowColEventArgs(e.RowIndex, e.ColumnIndex))
         End If
-    End Sub
-
-    Private Sub View_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
-        If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 AndAlso CanEdit(e.RowIndex, e.ColumnIndex) Then m_view.BeginEdit(True)
     End Sub
 
     Private Sub View_CurrentCellChanged(ByVal sender As Object, ByVal e As EventArgs)
@@ -544,6 +558,7 @@ Public Class C1FlexGrid
 
     ''' <summary>The clicked row is the cursor row already when MouseDown is raised.</summary>
     Private Sub View_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+        m_mouseDown = True
         Dim hit As DataGridView.HitTestInfo = m_view.HitTest(e.X, e.Y)
         If hit.RowIndex >= 0 AndAlso hit.ColumnIndex >= 0 Then SetSelection(hit.RowIndex, hit.RowIndex, hit.ColumnIndex)
         OnMouseDown(e)

@@ -530,7 +530,7 @@ Public Class C1FlexGrid
             TextRenderer.DrawText(e.Graphics, "...", Font, b, SystemColors.ControlText)
             t.Width -= cButtonWidth
         End If
-        Dim flags As TextFormatFlags = TextFormatFlags.NoPrefix Or TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis _
+        Dim flags As TextFormatFlags = TextFormatFlags.NoPrefix Or TextFormatFlags.NoPadding Or TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis _
             Or If(e.CellStyle.Alignment = DataGridViewContentAlignment.MiddleRight, TextFormatFlags.Right, TextFormatFlags.Left)
         Dim selected As Boolean = (e.State And DataGridViewElementStates.Selected) <> 0
         TextRenderer.DrawText(e.Graphics, Convert.ToString(e.FormattedValue), e.CellStyle.Font, t, If(selected, e.CellStyle.SelectionForeColor, e.CellStyle.ForeColor), flags)

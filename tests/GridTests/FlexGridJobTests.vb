@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports System.Xml.Linq
 Imports C1.Win.C1FlexGrid
@@ -201,6 +202,39 @@ Public Class FlexGridJobTests
         Assert.Equal(2, grid.Rows.Count)
         Assert.Equal("Totals", grid.Rows(1)("EntityID"))
         Assert.Null(grid.Rows(1)("TurnOver"))
+    End Sub
+
+    ''' <summary>A key as Mono's message loop takes it: to the focused window, pre-processed, else dispatched.</summary>
+    Private Shared Sub Press(ByVal k As Keys)
+        Dim flags As BindingFlags = BindingFlags.Static Or BindingFlags.NonPublic
+        Dim xplat As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI")
+        Dim msgType As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg")
+        Dim focus As IntPtr = CType(xplat.GetMethod("GetFocus", flags).Invoke(Nothing, Nothing), IntPtr)
+        Dim post As MethodInfo = xplat.GetMethod("PostMessage", flags, Nothing, New Type() {GetType(IntPtr), msgType, GetType(IntPtr), GetType(IntPtr)}, Nothing)
+        Dim target As Control = Control.FromHandle(focus)
+        Dim m As Message = Message.Create(focus, &H100, New IntPtr(k), IntPtr.Zero)
+        If target Is Nothing OrElse Not target.PreProcessMessage(m) Then post.Invoke(Nothing, New Object() {focus, [Enum].ToObject(msgType, &H100), New IntPtr(k), IntPtr.Zero})
+        post.Invoke(Nothing, New Object() {focus, [Enum].ToObject(msgType, &H101), New IntPtr(k), IntPtr.Zero})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>A typed digit opens the cell editor; after Escape cancels it the grid still takes the keys.</summary>
+    <Fact>
+    Public Sub EscapeInACellLeavesTheKeysWithTheGrid()
+        Dim grid As C1FlexGrid = GridOf(OpenForm("NewLimitReqTest", "gtUserH"))
+        grid.Rows.Count = 4
+        Dim view As DataGridView = DirectCast(grid.Controls(0), DataGridView)
+        Dim pressed As New List(Of Keys)
+        AddHandler grid.KeyDown, Sub(s, e) pressed.Add(e.KeyCode)
+        view.CurrentCell = view(3, 2)
+        view.Focus()
+        Press(Keys.D7)
+        Assert.True(view.IsCurrentCellInEditMode)
+        Press(Keys.Escape)
+        Assert.False(view.IsCurrentCellInEditMode)
+        Press(Keys.Right)
+        Assert.Equal(4, view.CurrentCell.ColumnIndex)
+        Assert.Contains(Keys.Right, pressed)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

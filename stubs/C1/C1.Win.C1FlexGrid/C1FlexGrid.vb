@@ -76,6 +76,8 @@ Public Class C1FlexGrid
                                           m_mouseRow = -1
                                           OnMouseLeave(e)
                                       End Sub
+        ' Mono's CancelEdit (Escape) drops the focused cell editor without focusing the view, as EndEdit does.
+        AddHandler m_view.ControlRemoved, Sub(s, e) If e.Control.Focused Then m_view.Focus()
         Controls.Add(m_view)
         Size = New Size(240, 150)
         m_rows.Count = 1

@@ -67,6 +67,8 @@ Public Class C1TrueDBGrid
         AddHandler m_grid.KeyDown, Sub(s, e) OnKeyDown(e)
         AddHandler m_grid.DoubleClick, Sub(s, e) OnDoubleClick(e)
         AddHandler m_grid.Click, Sub(s, e) OnClick(e)
+        ' Mono's CancelEdit (Escape) drops the focused cell editor without focusing the grid, as EndEdit does.
+        AddHandler m_grid.ControlRemoved, Sub(s, e) If e.Control.Focused Then m_grid.Focus()
         Controls.Add(m_grid)
         Size = New Size(240, 150)
     End Sub

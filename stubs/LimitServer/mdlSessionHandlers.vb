@@ -123,7 +123,8 @@ Public Module mdlSessionHandlers
 
         SendInPackets(s, MessageCodes.XtbToEnable, GetType(XtbForEnable), Table(bl.GetXtb()))
         SendInPackets(s, MessageCodes.Column2Hide, GetType(ColumnToHIDE), Table(bl.GetColumnNames()))
-        SendInPackets(s, MessageCodes.PredefinedReasons, GetType(PreDefinedReason), Table(bl.GetPredefinedReasons()))
+        SendInPackets(s, MessageCodes.PredefinedReasons, GetType(PreDefinedReason), Table(bl.GetPredefinedReasons()),
+                      Function(row) New PreDefinedReasonData With {.Reasons = row("Reason").ToString})
         SendInPackets(s, MessageCodes.LoginIDWiseLimitAmt, GetType(LoginIdWiseLimitAmt), Table(bl.GetLoginIDwiseLimitAmt()))
         SendInPackets(s, LimitClosedClients, GetType(LoginIdWiseLimitAmt), Table(bl.GetClCdListOfLimitCloSedClients()),
                       Function(row) New LoginIdWiseLimitAmtData With {.LoginId = row("ClientCode").ToString})

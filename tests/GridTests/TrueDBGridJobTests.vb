@@ -56,4 +56,27 @@ Public Class TrueDBGridJobTests
         Assert.True(view.BeginEdit(False))
         frm.Close()
     End Sub
+
+    ''' <summary>As Form1_Load: a 10-point bold column on the designer's 15-pixel rows still shows its text.</summary>
+    <Fact>
+    Public Sub BoldColumnTextIsDrawnOnShortRows()
+        Dim dt As New DataTable
+        dt.Columns.Add("ClientCode", GetType(String))
+        dt.Rows.Add("BPT01")
+        Dim frm As New Form
+        Dim grid As New C1TrueDBGrid With {.RowHeight = 15, .Dock = DockStyle.Fill}
+        frm.Controls.Add(grid)
+        grid.DataSource = dt
+        grid.Splits(0).DisplayColumns("ClientCode").Style.Font = New Drawing.Font(Drawing.FontFamily.GenericSansSerif, 10, Drawing.FontStyle.Bold)
+        frm.Show()
+        Application.DoEvents()
+        Dim view As DataGridView = DirectCast(grid.Controls(0), DataGridView)
+        view.ClearSelection()
+        Dim rc As Drawing.Rectangle = view.GetCellDisplayRectangle(0, 0, False)
+        Dim b As New Drawing.Bitmap(view.Width, view.Height)
+        view.DrawToBitmap(b, New Drawing.Rectangle(Drawing.Point.Empty, view.Size))
+        frm.Close()
+        ' Dark text pixels inside the cell.
+        Assert.True(Enumerable.Range(rc.Left + 1, rc.Width - 2).Sum(Function(x) Enumerable.Range(rc.Top + 1, rc.Height - 2).Count(Function(y) b.GetPixel(x, y).GetBrightness < 0.3)) > 20)
+    End Sub
 End Class

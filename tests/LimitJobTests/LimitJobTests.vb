@@ -144,6 +144,14 @@ Public Class LimitJobTests
         End Using
     End Sub
 
+    ''' <summary>Login brings the predefined reasons (seed: four) that Ctrl+R offers in the approval grids.</summary>
+    <Fact>
+    Public Sub LoginBringsThePredefinedReasons()
+        Client.LoginAs(m_fx, "HO01", "ho123")
+        Assert.Equal({"Approved as per policy", "Cheque not cleared", "Client limit closed", "Insufficient margin"},
+                     Ui.Get(Function() g_alReasons.Cast(Of String).ToArray))
+    End Sub
+
     ''' <summary>HO: Individual Approved Request lists the requests HO01 decided today (seed: EMK01, ENR01 twice) with their values.</summary>
     <Fact>
     Public Sub IndividualApprovedRequestShowsTheDecidedRequests()

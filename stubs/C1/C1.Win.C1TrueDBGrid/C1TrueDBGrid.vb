@@ -430,11 +430,27 @@ Public Class C1TrueDBGrid
         Return dc.ButtonAlways OrElse (m_grid.CurrentCell IsNot Nothing AndAlso m_grid.CurrentCell.RowIndex = r)
     End Function
 
+    ''' <summary>
+    ''' Button cells get their button. Text cells draw their formatted text themselves, clipped to
+    ''' the cell: the view's own drawing takes "&amp;" as a mnemonic prefix and, under Mono, leaves
+    ''' out text whose line does not fit whole (RowHeight 15 with a 10-point bold column).
+    ''' </summary>
     Private Sub Grid_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs)
-        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse Not HasButton(e.RowIndex, e.ColumnIndex) Then Return
-        e.Paint(e.ClipBounds, DataGridViewPaintParts.All)
-        Dim b As New Rectangle(e.CellBounds.Right - cButtonWidth - 1, e.CellBounds.Top + 1, cButtonWidth, e.CellBounds.Height - 3)
-        ControlPaint.DrawButton(e.Graphics, b, ButtonState.Normal)
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
+        If HasButton(e.RowIndex, e.ColumnIndex) Then
+            e.Paint(e.ClipBounds, DataGridViewPaintParts.All)
+            Dim b As New Rectangle(e.CellBounds.Right - cButtonWidth - 1, e.CellBounds.Top + 1, cButtonWidth, e.CellBounds.Height - 3)
+            ControlPaint.DrawButton(e.Graphics, b, ButtonState.Normal)
+        ElseIf TypeOf m_grid(e.ColumnIndex, e.RowIndex) Is DataGridViewTextBoxCell Then
+            e.Paint(e.ClipBounds, DataGridViewPaintParts.All And Not DataGridViewPaintParts.ContentForeground)
+            Dim selected As Boolean = (e.State And DataGridViewElementStates.Selected) <> 0
+            TextRenderer.DrawText(e.Graphics, Convert.ToString(e.FormattedValue), e.CellStyle.Font,
+                                  New Rectangle(e.CellBounds.X + 1, e.CellBounds.Y, e.CellBounds.Width - 2, e.CellBounds.Height),
+                                  If(selected, e.CellStyle.SelectionForeColor, e.CellStyle.ForeColor),
+                                  TextFormatFlags.NoPrefix Or TextFormatFlags.NoPadding Or TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter)
+        Else
+            Return
+        End If
         e.Handled = True
     End Sub
 

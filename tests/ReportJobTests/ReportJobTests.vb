@@ -123,6 +123,8 @@ Public Class ReportJobTests
         Assert.Equal(27200.0, CDbl(Cell(g, 1, "EquityBrokearge")))
         DoubleClickRow(g, 2)
         Assert.True(Ui.WaitFor(Function() g.Rows.Count = g.Rows.Fixed))
+        ' The server's message for the empty level disables the form until it is closed, as a user must before Back.
+        Assert.True(Ui.WaitFor(Function() Ui.Shown.Any(Function(s) s.StartsWith("Unable to Process GetBrokData")) AndAlso frm.Enabled))
         Ui.Run(Sub() CallPrivate(frm, "btnBack_Click", Nothing, EventArgs.Empty))
         Assert.True(Ui.WaitFor(Function() Column(g, "EntityID", 2).SequenceEqual({"R1", "R2"})))
         Ui.Run(Sub() CallPrivate(frm, "btnBack_Click", Nothing, EventArgs.Empty))

@@ -152,7 +152,7 @@ Public Class ClsAutoUpdate
                 ocFuncRespMain.Msg = "Version History Updated"
             ElseIf ocFuncRespNewVer.bStatus Then
                 ocFuncRespMain.bStatus = True
-                ocRetVersion.isNewVersionReleased = isNewVersionReleased
+                ocRetVersion.isNewVersionReleased = True
                 ocRetVersion.oVersionDetails = sUpdateHist
                 ocFuncRespMain.oRetObject = ocRetVersion
             Else
@@ -184,6 +184,7 @@ Public Class ClsAutoUpdate
                 Dim osVersion As New VersionDetails
                 osVersion = CType(Bytes2Struct(bytesVersion, osVersion.GetType), VersionDetails)
                 For iIndex As Integer = 0 To osVersion.ClientVersion.GetUpperBound(0)
+                    If String.IsNullOrEmpty(osVersion.ClientVersion(iIndex).FileName) Then Continue For
                     ' The array grows by one slot for each entry copied.
                     ReDim Preserve ossVersion.ClientVersion(ossVersion.ClientVersion.GetUpperBound(0) + 1)
                     ossVersion.ClientVersion(ossVersion.ClientVersion.GetUpperBound(0)) = osVersion.ClientVersion(iIndex)

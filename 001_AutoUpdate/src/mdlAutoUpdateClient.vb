@@ -53,9 +53,9 @@ Public Module mdlAutoUpdateClient
             Dim ocFileIO As New clsFileIO
             With ocFileIO
                 If Not bStatus Then
-                    sMsg &= " Error occured at " & Now.ToString("dd-MMM-yyyy hh:mm:ss tt") & sMsg
+                    sMsg &= " Error occured at " & Now.ToString("dd-MMM-yyyy hh:mm:ss tt")
                 Else
-                    sMsg &= " Status at " & Now.ToString("dd-MMM-yyyy hh:mm:ss tt") & sMsg
+                    sMsg &= " Status at " & Now.ToString("dd-MMM-yyyy hh:mm:ss tt")
                 End If
                 .WriteToFile(Application.StartupPath & "\AutoUpdateLog.log", sMsg & vbNewLine, False)
             End With

@@ -11,6 +11,7 @@ Public Class clsBusLogic
 #Region "GlobalVariables"
     Public g_MSMQIP As String = "127.0.0.1"
     Private m_sConnStr As String
+    Private m_bQueueSent As Boolean
 
     ''' <summary>
     ''' Setting this also passes the value to g_oClsUser, so both work against the same database.
@@ -1181,8 +1182,8 @@ Public Class clsBusLogic
 #End Region
 #Region "UpdateMSMQReq"
     ''' <summary>
-    ''' Routes on the client type, compared in upper case. bStatus True means only that a branch
-    ''' ran, not that a queue accepted anything. The Process subs catch and log their own errors and
+    ''' Routes on the client type, compared in upper case. Where a message goes out, bStatus True
+    ''' means the queue accepted it; otherwise it means only that a branch ran. The Process subs catch and log their own errors and
     ''' return nothing.
     ''' </summary>
     Public Function UpdateMSMQReq(ByVal oUpdateStatus As LimitStructure.mdlStructureServer.UpdateStatusHo, ByVal iMSMQType As Short, ByVal sStr As String) As FuncResponse
@@ -1192,11 +1193,13 @@ Public Class clsBusLogic
             ' send. A Nothing client type throws on ToString and also ends with False.
             If (sStr.ToString.ToUpper = "EMK") Then
             ElseIf (sStr.ToString.ToUpper = "BPT") Then
+                m_bQueueSent = False
                 ProcessMSMQVer91XBPT(oUpdateStatus, iMSMQType)
-                oRetResponse.bStatus = True
+                oRetResponse.bStatus = m_bQueueSent
             ElseIf (sStr.ToString.ToUpper = "NIR") Then
                 ' For "NIR" only type 2 produces a message. Types 1, 3 and 4 report success
                 ' without sending anything.
+                m_bQueueSent = (iMSMQType <> 2)
                 If iMSMQType = 2 Then
                     If oUpdateStatus.Segment.Trim = "E" Then
                         ProcessMSMQVer91X(oUpdateStatus, iMSMQType)
@@ -1205,7 +1208,7 @@ Public Class clsBusLogic
                     End If
 
                 End If
-                oRetResponse.bStatus = True
+                oRetResponse.bStatus = m_bQueueSent
             ElseIf (sStr.ToString.ToUpper = "ENR") Then
                 ' UpdatexNeutrino ignores the type. Every message type routed here repeats the
                 ' same database update, up to four times in one UpdateMSMQ call.
@@ -1360,7 +1363,7 @@ Public Class clsBusLogic
                     ' a bare "|". The log line is written before Send, so it appears even when the
                     ' send fails.
                     CreateMsMQFile(stLimitUpdate, CType(oUpdateStatus.ClientCode.Trim.ToString(), String) & "|" & dealerID.Trim, CType(oUpdateStatus.GroupID.ToString, String))
-                    motp.Send(b, "LimitUpdate")
+                    m_bQueueSent = motp.Send(b, "LimitUpdate")
                 Else
                     stLimitUpdate2 = New LimitStructure.mdlStructureServer.MSMQUpload()
                     stLimitUpdate2.MsgHdr.TimeStamp = Now
@@ -1371,7 +1374,7 @@ Public Class clsBusLogic
                     stLimitUpdate2.UploadData = sLimitMsg
                     Dim b() As Byte = LimitStructure.mdlCommon.Struct2Bytes(stLimitUpdate2)
                     CreateMsMQFile(stLimitUpdate2, CType(oUpdateStatus.ClientCode.Trim.ToString(), String) & "|" & dealerID.Trim, CType(oUpdateStatus.GroupID.ToString, String))
-                    motp.Send(b, "LimitUpdate")
+                    m_bQueueSent = motp.Send(b, "LimitUpdate")
                 End If
             Else
                 ' MsgBox blocks the calling thread until it is dismissed. The text shows the class
@@ -1525,6 +1528,7 @@ Public Class clsBusLogic
                 ' the same daily file.
                 CreateMsMQFileForEvlaLia(stLimitUpdate2, CType(oUpdateStatus.ClientCode.Trim.ToString() & "--C", String), CType(oUpdateStatus.GroupID.ToString, String))
                 Dim bSend As Boolean = motp.Send(b, "LimitUpdate")
+                m_bQueueSent = bSend
                 If bSend = True Then
 
                 Else
@@ -1579,6 +1583,7 @@ Public Class clsBusLogic
                 Dim b() As Byte = LimitStructure.mdlCommon.Struct2Bytes(stLimitUpdate2)
                 CreateMsMQFileForEvlaLia(stLimitUpdate2, CType(oUpdateStatus.ClientCode.Trim.ToString(), String), CType(oUpdateStatus.GroupID.ToString, String))
                 Dim bSend As Boolean = motp.Send(b, "LimitUpdate")
+                m_bQueueSent = bSend
                 If bSend = True Then
 
                 Else

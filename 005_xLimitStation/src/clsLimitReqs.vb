@@ -442,7 +442,7 @@ Public Class clsLimitReqs
     Public Function GetGroupID(ByVal sClientCode As String) As String
         Try
             If m_htLimitReqs.Contains(sClientCode.Trim) = True Then
-                Dim htLimit As Hashtable = m_htLimitReqs.Item(sClientCode)
+                Dim htLimit As Hashtable = m_htLimitReqs.Item(sClientCode.Trim)
                 If htLimit.Contains(0) Then
                     Dim stInitData As LimitStructure.mdlStructureServer.InitLimitData = htLimit.Item(0)
                     Return stInitData.GroupID
@@ -539,9 +539,9 @@ Public Class clsLimitReqs
                                 ' The sorted list is keyed by approval time, so its last entry
                                 ' is the most recently approved value, not the largest. For
                                 ' example, 50000 approved at 1000 and 30000 approved at 1200
-                                ' returns 30000. Two approvals with the same time make Add
-                                ' throw, and the method then returns 0.
-                                m_sssort.Add(m_stLimitReq.iAppDateTime, m_stLimitReq.AppLimit.M2MLimitCash)
+                                ' returns 30000. Two approvals with the same time share one
+                                ' entry, and the later one written is kept.
+                                m_sssort.Item(m_stLimitReq.iAppDateTime) = m_stLimitReq.AppLimit.M2MLimitCash
                                 m_iCount = 1
                             End If
                         End If
@@ -580,7 +580,7 @@ Public Class clsLimitReqs
                             ' Only segment "C" approvals count here. The fallback is the
                             ' morning M2MlimitFno.
                             If m_stLimitReq.AppLimit.M2MlimitFno <> 0 AndAlso m_stLimitReq.Segment = "C" Then
-                                m_sssort.Add(m_stLimitReq.iAppDateTime, m_stLimitReq.AppLimit.M2MlimitFno)
+                                m_sssort.Item(m_stLimitReq.iAppDateTime) = m_stLimitReq.AppLimit.M2MlimitFno
                                 m_iCount = 1
                             End If
                         End If
@@ -614,7 +614,7 @@ Public Class clsLimitReqs
                             ' Unlike the M2M and option lookups, this one does not filter by
                             ' segment. Any approved request with a non-zero exposure counts.
                             If m_stLimitReq.AppLimit.FNOExposure <> 0 Then
-                                m_sssort.Add(m_stLimitReq.iAppDateTime, m_stLimitReq.AppLimit.FNOExposure)
+                                m_sssort.Item(m_stLimitReq.iAppDateTime) = m_stLimitReq.AppLimit.FNOExposure
                                 m_iCount = 1
                             End If
                         End If
@@ -648,7 +648,7 @@ Public Class clsLimitReqs
                             ' Only segment "O" approvals count here. The fallback is the
                             ' morning FNOOption.
                             If m_stLimitReq.AppLimit.FNOOption <> 0 AndAlso m_stLimitReq.Segment = "O" Then
-                                m_sssort.Add(m_stLimitReq.iAppDateTime, m_stLimitReq.AppLimit.FNOOption)
+                                m_sssort.Item(m_stLimitReq.iAppDateTime) = m_stLimitReq.AppLimit.FNOOption
                                 m_iCount = 1
                             End If
                         End If
@@ -682,7 +682,7 @@ Public Class clsLimitReqs
                         If m_stLimitReq.iAppDateTime <> 0 Then
                             ' This one has no segment filter either.
                             If m_stLimitReq.AppLimit.MarginFno <> 0 Then
-                                m_sssort.Add(m_stLimitReq.iAppDateTime, m_stLimitReq.AppLimit.MarginFno)
+                                m_sssort.Item(m_stLimitReq.iAppDateTime) = m_stLimitReq.AppLimit.MarginFno
                                 m_iCount = 1
                             End If
                         End If
@@ -715,7 +715,7 @@ Public Class clsLimitReqs
                         If m_stLimitReq.iAppDateTime <> 0 Then
                             ' This one has no segment filter either.
                             If m_stLimitReq.AppLimit.MarginCash <> 0 Then
-                                m_sssort.Add(m_stLimitReq.iAppDateTime, m_stLimitReq.AppLimit.MarginCash)
+                                m_sssort.Item(m_stLimitReq.iAppDateTime) = m_stLimitReq.AppLimit.MarginCash
                                 m_iCount = 1
                             End If
                         End If
@@ -845,10 +845,9 @@ Public Class clsLimitReqs
                 Dim htLimit As Hashtable = m_htLimitReqs.Item(sClientCode)
                 Randomize(Now.Minute * 60 + Now.Second)
                 Dim iReqID As Integer = 0
-                ' Starting at 0 means a draw happens only when key 0 is taken. With a morning
-                ' record present, the reserved key is therefore never returned, but a client
-                ' table without key 0 gets 0.
-                Do While htLimit.Contains(iReqID) = True
+                ' Starting at 0 forces at least one draw, and 0 itself is never returned, since
+                ' key 0 stays reserved for the morning record even before one is loaded.
+                Do While iReqID = 0 OrElse htLimit.Contains(iReqID) = True
                     iReqID = CInt(Rnd() * 100000)
                 Loop
                 Return iReqID
@@ -872,12 +871,15 @@ Public Class clsLimitReqs
                     ' The seed is only the current millisecond, 0 to 999, so the file names
                     ' drawn can repeat.
                     Dim sFileName As String = Application.StartupPath & "\Image" & CStr(Rnd() * 100000)
-                    Dim m_ofile As New IO.FileStream(sFileName, IO.FileMode.OpenOrCreate, System.IO.FileAccess.Write)
+                    Dim m_ofile As New IO.FileStream(sFileName, IO.FileMode.Create, System.IO.FileAccess.Write)
                     Dim m_BWriter As New System.IO.BinaryWriter(m_ofile)
-                    m_BWriter.Write(CType(htLimit.Item(iReqID), DayReqWithChqImage).ImageData)
-                    m_BWriter.Flush()
-                    m_BWriter.Close()
-                    m_ofile.Close()
+                    Try
+                        m_BWriter.Write(CType(htLimit.Item(iReqID), DayReqWithChqImage).ImageData)
+                        m_BWriter.Flush()
+                    Finally
+                        m_BWriter.Close()
+                        m_ofile.Close()
+                    End Try
                     m_BWriter = Nothing
                     m_ofile.Dispose()
                     Return sFileName
@@ -946,9 +948,9 @@ Public Class clsLimitReqs
             Dim m_htCopy As Hashtable = m_htLimitReqs.Clone
             For Each dt As DictionaryEntry In m_htCopy
                 Dim umlimit As Hashtable = CType(dt.Value, Hashtable)
-                ' Tables with a single entry are passed over. A docket number that matches no
+                ' Empty tables are passed over. A docket number that matches no
                 ' request is dropped without any log entry.
-                If umlimit.Count > 1 Then
+                If umlimit.Count > 0 Then
                     For Each dtLimit As DictionaryEntry In umlimit
                         If CInt(dtLimit.Key) <> 0 Then
                             Dim stSaveLimitReq As DayReqWithChqImage = CType(dtLimit.Value, DayReqWithChqImage)
@@ -981,7 +983,7 @@ Public Class clsLimitReqs
         Try
 
             If m_htLimitReqs.Contains(sClientCode.Trim) = True Then
-                Dim htLimit As Hashtable = m_htLimitReqs.Item(sClientCode)
+                Dim htLimit As Hashtable = m_htLimitReqs.Item(sClientCode.Trim)
                 If htLimit.Contains(0) Then
                     Dim stInitData As LimitStructure.mdlStructureServer.InitLimitData = htLimit.Item(0)
                     If (stInitData.LimitClosed.ToString = "LC") Then

@@ -67,8 +67,9 @@ Public Class frmLimitUpdationLog
         Try
             If SendData2Server(New Byte() {}, MessageCodes.LimitUpdationLog) = False Then
                 MsgBox("Error In Sending Request To Server")
+            Else
+                UpdateTitleStartRequest()
             End If
-            UpdateTitleStartRequest()
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -84,9 +84,10 @@ Public Class frmMappedIPList
             If Not SendData2Server(New Byte() {}, CType(14031, MessageCodes)) Then
 
                 MsgBox("Error In Sending Request To Server")
+            Else
+                ''/---  Now Update The Grid Title Text = Form's Title Text + Start Request --
+                UpdateTitleStartRequest()
             End If
-            ''/---  Now Update The Grid Title Text = Form's Title Text + Start Request --
-            UpdateTitleStartRequest()
             ''/--- Re-Set the ForeColor of the Header ----------------------------------
             cfgMappedIpAddresses.Styles(C1.Win.C1FlexGrid.CellStyleEnum.Fixed).ForeColor = m_objGS.Header.ForeColor
         Catch ex As Exception

@@ -39,12 +39,12 @@ Public Class frmUploadCheque
     End Sub
 
     Public Sub ConvertBytesToImageFile(ByVal ImageData() As Byte, ByVal FilePath As String)
-        Dim bw As BinaryWriter
-        Dim fl As FileStream
+        Dim bw As BinaryWriter = Nothing
+        Dim fl As FileStream = Nothing
 
         Try
             FilePath = GetImagePath(FilePath)
-            fl = New FileStream(FilePath, FileMode.OpenOrCreate, FileAccess.Write)
+            fl = New FileStream(FilePath, FileMode.Create, FileAccess.Write)
             bw = New BinaryWriter(fl)
 
             bw.Write(ImageData)
@@ -57,6 +57,9 @@ Public Class frmUploadCheque
         Catch excp As Exception
             ErrorLog(excp)
 
+        Finally
+            If bw IsNot Nothing Then bw.Close()
+            If fl IsNot Nothing Then fl.Close()
         End Try
     End Sub
 

@@ -183,12 +183,13 @@ Public Module mdlCommon
     Public Function GetPublicIP() As String
         Dim oClient As New System.Net.WebClient
         GetPublicIP = String.Empty
+        Dim sPath As String = Application.StartupPath & "\IP.txt"
+        Dim FS As FileStream = Nothing
+        Dim r As StreamReader = Nothing
         Try
-            Dim sPath As String = Application.StartupPath & "\IP.txt"
-            Dim FS As FileStream
             oClient.DownloadFile("http://www.whatismyip.com/", sPath)
             FS = New FileStream(sPath, FileMode.Open)
-            Dim r As StreamReader = New StreamReader(FS)
+            r = New StreamReader(FS)
             Dim str As String = r.ReadToEnd
             Dim ipStartIndex As Integer = 0
             ipStartIndex = str.IndexOf("Your IP Address Is ")
@@ -199,11 +200,12 @@ Public Module mdlCommon
                 Dim sLoginIP As String = str.Substring(ipStartIndex + 19, ipEndIndex - (ipStartIndex + 19))
                 GetPublicIP = sLoginIP
             End If
-            r.Close()
-            FS.Close()
-            Kill(sPath)
         Catch err As Exception
             ErrorLog(err)
+        Finally
+            If Not r Is Nothing Then r.Close()
+            If Not FS Is Nothing Then FS.Close()
+            If File.Exists(sPath) Then Kill(sPath)
         End Try
     End Function
 
@@ -365,7 +367,7 @@ Public Module mdlCommon
                     For i = 0 To iExcelRows
                         sExcelFileName = dlgSaveExcel.FileName.Substring(0, InStrRev(dlgSaveExcel.FileName, ".") - 1)
                         sExcelFileExt = dlgSaveExcel.FileName.Substring(InStrRev(dlgSaveExcel.FileName, ".") - 1)
-                        cellRange = Grid.GetCellRange((i * 65535) + 1, 0, Math.Min(((i + 1) * 65535) - 1, Grid.Rows.Count - 1), Grid.Cols.Count - 1)
+                        cellRange = Grid.GetCellRange((i * 65535) + 1, 0, Math.Min((i + 1) * 65535, Grid.Rows.Count - 1), Grid.Cols.Count - 1)
                         Grid.Select(cellRange, False)
                         Grid.SaveExcel(sExcelFileName & sExcelFileExt, "Sheet" & (i + 1).ToString, FileFlags.IncludeFixedCells Or FileFlags.SelectedRowsOnly)
                     Next

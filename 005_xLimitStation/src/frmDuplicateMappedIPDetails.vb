@@ -83,12 +83,13 @@ Public Class frmDuplicateMappedIPDetails
             csMismatch.BackColor = System.Drawing.Color.Yellow
 
 
-            ' The request carries an empty payload. The title and wait cursor are set even when
-            ' sending fails.
+            ' The request carries an empty payload. The title and wait cursor are set only when
+            ' it went out.
             If Not SendData2Server(New Byte() {}, LimitStructure.mdlStructureServer.MessageCodes.ClientCodeManagerMismatch) Then
                 MsgBox("Error In Sending Request To Server")
+            Else
+                UpdateTitleStartRequest()
             End If
-            UpdateTitleStartRequest()
 
         Catch ex As Exception
             ErrorLog(ex)

@@ -174,6 +174,7 @@ Public Class frmEntityWiseRevenueTracker
                         UpdateTitleStartRequest()
                         If Not SendData2Server(Struct2Bytes(oReq), MessageCodes.BrokGridDataEntityWise) Then
                             MsgBox("Error In Sending Data")
+                            UpdateTitlePopulateDone()
                         End If
                     Else
                         MsgBox("Wrong Date Selection")
@@ -191,6 +192,7 @@ Public Class frmEntityWiseRevenueTracker
                         UpdateTitleStartRequest()
                         If Not SendData2Server(Struct2Bytes(oReq), MessageCodes.BrokGridDataDateWise) Then
                             MsgBox("Error In Sending Data")
+                            UpdateTitlePopulateDone()
                         End If
                     Else
                         MsgBox("Wrong Date Selection")
@@ -318,8 +320,11 @@ Public Class frmEntityWiseRevenueTracker
                 ' Designations are kept in a global dictionary and requested only while it is
                 ' empty. The reply is loaded through PopulateCmb(al).
                 If g_DesignationMaster.Count = 0 Then
-                    If Not SendData2Server(Struct2Bytes(New ClientReq() With {.UserID = gblVar.UserID}), MessageCodes.DesignationMaster) Then MsgBox("Error In Sending Request To Server")
-                    UpdateTitleStartRequest()
+                    If Not SendData2Server(Struct2Bytes(New ClientReq() With {.UserID = gblVar.UserID}), MessageCodes.DesignationMaster) Then
+                        MsgBox("Error In Sending Request To Server")
+                    Else
+                        UpdateTitleStartRequest()
+                    End If
                 Else
                     PopulateCmb()
                 End If

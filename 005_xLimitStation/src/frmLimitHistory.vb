@@ -173,8 +173,9 @@ Public Class frmLimitHistory
                 Dim oReqNo As MessageCodes = MessageCodes.GetLimitHistoryDate
                 If SendData2Server(New Byte() {}, oReqNo) = False Then
                     MsgBox("Error In Sending Request To Server")
+                Else
+                    UpdateTitleStartRequest()
                 End If
-                UpdateTitleStartRequest()
             Else
                 AddDatesToCmb(g_alHistoryDate)
             End If

@@ -282,6 +282,7 @@ Public Class frmSalesMisReport
                                 m_PrevEth = objBrokGridDataReq.Eth
                                 If (Not SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objBrokGridDataReq), LimitStructure.mdlStructureServer.MessageCodes.BrokGridData)) Then
                                     MsgBox("Error In Sending Data")
+                                    UpdateTitlePopulateDone()
                                 End If
                             Case eMisReportType.RMPerf
                                 UpdateTitleStartRequest()
@@ -289,6 +290,7 @@ Public Class frmSalesMisReport
                                 m_PrevEth = objBrokGridDataReq.Eth
                                 If (Not SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objBrokGridDataReq), LimitStructure.mdlStructureServer.MessageCodes.RMPerf)) Then
                                     MsgBox("Error In Sending Data")
+                                    UpdateTitlePopulateDone()
                                 End If
 
                             Case eMisReportType.ExchWiseMisReport
@@ -575,6 +577,7 @@ Public Class frmSalesMisReport
                 UpdateTitleStartRequest()
                 If (Not SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objBrokGridDataReq), LimitStructure.mdlStructureServer.MessageCodes.GetEntityIds)) Then
                     MsgBox("Error In Sending Request To Server")
+                    UpdateTitlePopulateDone()
                 End If
 
             Else

@@ -30,7 +30,24 @@ Public Class AutoUpdateTests
         oUpdate.UpdatendSaveClientVersion(sDir, bNew)
         Assert.True(bNew)
         Assert.Contains("b.txt" & vbTab & " - File Changed", File.ReadAllText(sHistory))
+        Assert.Matches(" Version Updated  Status at \S+ \S+ [AP]M$", File.ReadAllLines(Path.Combine(Application.StartupPath, "AutoUpdateLog.log")).Last)
         Assert.True(File.Exists(Path.Combine(Application.StartupPath, "CLIENTVERSION_OLD.dat")))
+    End Sub
+
+    ''' <summary>Ten files saved, then one taken away: the empty slots of the new scan's last packet are no new files.</summary>
+    <Fact> Public Sub EmptySlotsOfTheLastPacketAreNoNewRelease()
+        Dim sDir As String = NewReleaseFolder()
+        For i As Integer = 3 To 10
+            File.WriteAllText(Path.Combine(sDir, i & ".txt"), "")
+        Next
+        File.Delete(Path.Combine(Application.StartupPath, "CLIENTVERSION.dat"))
+        Dim oUpdate As New AutoUpdate.ClsAutoUpdate
+        Dim bNew As Boolean
+        oUpdate.UpdatendSaveClientVersion(sDir, bNew)
+        File.Delete(Path.Combine(sDir, "a.txt"))
+        bNew = False
+        oUpdate.UpdatendSaveClientVersion(sDir, bNew)
+        Assert.False(bNew)
     End Sub
 
     <Fact> Public Sub VersionsOfAllFilesAreKeyedByName()

@@ -204,6 +204,25 @@ Public Class LimitJobTests
         Assert.Contains("Total Records  : " & asCodes.Length, Ui.Get(Function() Ctl(Of ToolStripItem)(f, "tlpTotalRecords").Text))
     End Sub
 
+    ''' <summary>
+    ''' The client's table of the day's requests: two approvals of one client in the same second
+    ''' still give the approved limit; a client holding requests but no morning record gets a new
+    ''' request ID other than the morning record's 0, and its cheque image is kept.
+    ''' </summary>
+    <Fact>
+    Public Sub RequestTableKeepsSameSecondApprovalsAndClientsWithoutAMorningRecord()
+        Dim oReqs As New clsLimitReqs
+        For Each iReqID As Integer In {1, 2}
+            oReqs.AddLimitReq(New ReqLimitData With {.ClientCode = "BPT01", .ClientReqID = iReqID, .DocketNo = 70 + iReqID, .Segment = "E",
+                              .iAppDateTime = 1000, .AppLimit = New LimitData With {.M2MLimitCash = 50000}})
+        Next
+        Assert.Equal(50000.0F, oReqs.GetMaxM2MLimitCash("BPT01"))
+        Assert.NotEqual(0, oReqs.GetNewReqID("BPT01"))
+        oReqs.AddLimitReq(New ReqLimitData With {.ClientCode = "NIR01", .ClientReqID = 5, .DocketNo = 80})
+        oReqs.AddChequeImage(80, New Byte() {1, 2, 3})
+        Assert.Equal(New Byte() {1, 2, 3}, oReqs.GetChqImage("NIR01", 5))
+    End Sub
+
     ''' <summary>A branch's New Limit Request as the branch client sends it; returns the HO copy's echo to the branch.</summary>
     Private Function SendRequest(ByVal br As Peer, ByVal sClient As String, ByVal sngAmt As Single) As ReqLimitData
         br.Send(MessageCodes.NewLimit, New ReqLimitData With {.ClientCode = sClient, .DocketNo = -1, .ClientReqID = 900 + CInt(sngAmt \ 1000),

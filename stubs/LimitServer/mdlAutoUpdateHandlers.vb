@@ -1,4 +1,4 @@
-' Stand-in for the Limit server: auto-update of the client 005_xLimitStation from the release folder
+' Stand-in for the Limit server: auto-update of the client xLimitStation from the release folder
 ' (RELEASE of LimitServer.cfg). At login, LoginResponse.NewVersion is set when the release's
 ' xLimitStation.exe has a higher file version than the version the client sent (VerNo). The client then
 ' sends ClientVersionReq: the release's file list goes back as VersionDetails packets, built by

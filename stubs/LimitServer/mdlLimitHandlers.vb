@@ -1,4 +1,4 @@
-' Stand-in for the Limit server: the limit-request jobs of the client 005_xLimitStation, each
+' Stand-in for the Limit server: the limit-request jobs of the client xLimitStation, each
 ' answered through LimitDataLayer.clsBusLogic. BankDetails (bank list), NewLimit (store, echo to
 ' the sender, forward to HO clients), AddChequeImage (chunks stored at the last one), ImageView
 ' (image sent back in chunks), CancelAddLimitReq, UpdateStatusByHo (HO decision: store, post to

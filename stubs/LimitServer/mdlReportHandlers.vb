@@ -1,4 +1,4 @@
-' Stand-in for the Limit server: the list and report jobs of the client 005_xLimitStation, each
+' Stand-in for the Limit server: the list and report jobs of the client xLimitStation, each
 ' answered through LimitDataLayer.clsBusLogic in the packets the client's mdlResponse reads.
 ' Limit updation log, mapped IP list, client code manager mismatch, limit history (dates, a date's
 ' client codes, rows; also the BP variants), and the revenue tracker (entity tree, exchanges,

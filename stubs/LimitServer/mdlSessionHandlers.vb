@@ -1,4 +1,4 @@
-' Stand-in for the Limit server: the session requests of the client 005_xLimitStation.
+' Stand-in for the Limit server: the session requests of the client xLimitStation.
 ' ServerConfig (first run: logos then colours), VerNo, Login (+ the data pushed after a good login),
 ' PwdChangeRequest and LogOff, each answered through LimitDataLayer.clsBusLogic.
 Imports LimitStructure.mdlStructureServer

@@ -402,7 +402,7 @@ Public Class FrmTBGrid
                     Segment = ctbtest.Columns("Segment").CellText(i).ToString().Trim()
                     ' Every approve, partly-approve and reject path in this form sends the same
                     ' value 3.
-                    stUpdate.iAdHocLimit = 3
+                    stUpdate.iAdHocLimit = enAdHocType.Addition
                     ' The grid shows the segment as EQUITY, COMMODITY or OPTIONS. It is mapped
                     ' back here to the one-letter code read at load. Any other text matches no
                     ' branch, so the message goes out with Segment and the segment amounts unset.
@@ -482,7 +482,7 @@ Public Class FrmTBGrid
                     GroupID = g_objLimitReqs.GetGroupID(ctbtest.Columns("ClientCode").CellText(i).ToString.Trim)
                     stUpdate = New UpdateStatusHo
                     Segment = ctbtest.Columns("Segment").CellText(i).ToString().Trim()
-                    stUpdate.iAdHocLimit = 3
+                    stUpdate.iAdHocLimit = enAdHocType.Addition
                     If Segment = "EQUITY" Then
                         stUpdate.Segment = "E"
                         stUpdate.AppLimit.M2MLimitCash = Conv2Sng(ctbtest.Columns("LimitAmount").CellText(i))
@@ -548,7 +548,7 @@ Public Class FrmTBGrid
                     GroupID = g_objLimitReqs.GetGroupID(ctbtest.Columns("ClientCode").CellText(i).ToString.Trim)
                     stUpdate = New UpdateStatusHo
                     Segment = ctbtest.Columns("Segment").CellText(i).ToString().Trim()
-                    stUpdate.iAdHocLimit = 3
+                    stUpdate.iAdHocLimit = enAdHocType.Addition
                     If Segment = "EQUITY" Then
                         stUpdate.Segment = "E"
                         ' A rejection sends zero for the segment amount and for CashBuy, CashSell,
@@ -813,7 +813,7 @@ Public Class FrmTBGrid
 
                     If MsgBox("Are you sure ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Approve Limit Request") = MsgBoxResult.Yes Then
 
-                        stUpdate.iAdHocLimit = 3
+                        stUpdate.iAdHocLimit = enAdHocType.Addition
                         Dim Segment As String = ctbtest.Columns("Segment").CellText(ctbtest.Row).ToString().Trim()
                         If Segment = "EQUITY" Then
                             stUpdate.Segment = "E"
@@ -866,7 +866,7 @@ Public Class FrmTBGrid
                 If ctbtest.Columns("Status").CellText(ctbtest.Row).ToString = eStatus.Pending.ToString Then
                     If MsgBox("Are you sure ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "PartlyApproved Limit Request") = MsgBoxResult.Yes Then
 
-                        stUpdate.iAdHocLimit = 3
+                        stUpdate.iAdHocLimit = enAdHocType.Addition
                         Dim Segment As String = ctbtest.Columns("Segment").CellText(ctbtest.Row).ToString().Trim()
                         If Segment = "EQUITY" Then
                             stUpdate.Segment = "E"
@@ -918,7 +918,7 @@ Public Class FrmTBGrid
                     If MsgBox("Are you sure ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Reject Limit Request") = MsgBoxResult.Yes Then
 
 
-                        stUpdate.iAdHocLimit = 3
+                        stUpdate.iAdHocLimit = enAdHocType.Addition
                         Dim Segment As String = ctbtest.Columns("Segment").CellText(ctbtest.Row).ToString().Trim()
                         If Segment = "EQUITY" Then
                             stUpdate.Segment = "E"

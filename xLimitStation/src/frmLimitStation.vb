@@ -209,7 +209,7 @@ Partial Public Class frmLimitStation
             'write code for defining ap automatic ABove limit approved  and send to client
             If g_objLimitReqs.IsClCdLimitClosed(Me.cmbClientCode.Text.Trim) = True Then
                 ' A client whose limit is closed always gets LimitReqType 0, whatever the amount.
-                stLimt.LimitReqType = 0
+                stLimt.LimitReqType = eLimitReqType.SendTOHo
             Else
                 loginIDwiseExistinglimit = GetLoginIDWiseLimitUpdatedAmt()
 
@@ -236,7 +236,7 @@ Partial Public Class frmLimitStation
                     ' Act is an Integer, so any non-zero value counts as True. That gives
                     ' LimitReqType 0 and leaves ApprovedBy unset.
                     If Act Then
-                        stLimt.LimitReqType = 0
+                        stLimt.LimitReqType = eLimitReqType.SendTOHo
                     Else
                         stLimt.LimitReqType = eLimitReqType.DirectUpdate
                         stLimt.ApprovedBy = gblVar.UserID.Trim
@@ -254,7 +254,7 @@ Partial Public Class frmLimitStation
             ' even when the send fails.
             g_objLimitReqs.AddLimitReq(stLimt.ClientCode, stLimt.ClientReqID, stLimtData)
 
-            If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(stLimt), CType(14009, MessageCodes)) Then
+            If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(stLimt), MessageCodes.NewLimit) Then
 
                 ' After a successful send the label shows the larger of the base maximum and the
                 ' deposit. Example: a maximum of 200000 and a deposit of 150000 shows 200000.
@@ -322,7 +322,7 @@ Partial Public Class frmLimitStation
 
             'write code for defining ap automatic ABove limit approved  and send to client
             If g_objLimitReqs.IsClCdLimitClosed(Me.cmbClientCode.Text.Trim) = True Then
-                stLimt.LimitReqType = 0
+                stLimt.LimitReqType = eLimitReqType.SendTOHo
             Else
                 loginIDwiseExistinglimit = GetLoginIDWiseLimitUpdatedAmt()
 
@@ -330,7 +330,7 @@ Partial Public Class frmLimitStation
                     stLimt.LimitReqType = eLimitReqType.DirectUpdate
                     stLimt.ApprovedBy = gblVar.UserID.Trim
                 ElseIf loginIDwiseExistinglimit < stLimt.ReqLimit.CashBuy Then
-                    stLimt.LimitReqType = 0
+                    stLimt.LimitReqType = eLimitReqType.SendTOHo
                 Else
                     stLimt.LimitReqType = eLimitReqType.DirectUpdate
                     stLimt.ApprovedBy = gblVar.UserID.Trim
@@ -343,7 +343,7 @@ Partial Public Class frmLimitStation
             stLimtData.ImageData = DirectCast(CObj(Me.xtbFilePath.Tag), Byte())
             g_objLimitReqs.AddLimitReq(stLimt.ClientCode, stLimt.ClientReqID, stLimtData)
 
-            If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(stLimt), CType(14009, MessageCodes)) Then
+            If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(stLimt), MessageCodes.NewLimit) Then
 
                 If m_iMaxlimitAmt < m_iDeposit Then
                     Me.lblMarginAmt.Text = m_iDeposit
@@ -409,7 +409,7 @@ Partial Public Class frmLimitStation
 
             'write code for defining ap automatic ABove limit approved  and send to client
             If g_objLimitReqs.IsClCdLimitClosed(Me.cmbClientCode.Text.Trim) = True Then
-                stLimt.LimitReqType = 0
+                stLimt.LimitReqType = eLimitReqType.SendTOHo
             Else
                 loginIDwiseExistinglimit = GetLoginIDWiseLimitUpdatedAmt()
 
@@ -417,7 +417,7 @@ Partial Public Class frmLimitStation
                     stLimt.LimitReqType = eLimitReqType.DirectUpdate
                     stLimt.ApprovedBy = gblVar.UserID.Trim
                 ElseIf loginIDwiseExistinglimit < stLimt.ReqLimit.CashBuy Then
-                    stLimt.LimitReqType = 0
+                    stLimt.LimitReqType = eLimitReqType.SendTOHo
                 Else
                     stLimt.LimitReqType = eLimitReqType.DirectUpdate
                     stLimt.ApprovedBy = gblVar.UserID.Trim
@@ -430,7 +430,7 @@ Partial Public Class frmLimitStation
             stLimtData.ImageData = DirectCast(CObj(Me.xtbFilePath.Tag), Byte())
             g_objLimitReqs.AddLimitReq(stLimt.ClientCode, stLimt.ClientReqID, stLimtData)
 
-            If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(stLimt), CType(14009, MessageCodes)) Then
+            If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(stLimt), MessageCodes.NewLimit) Then
 
                 If m_iMaxlimitAmt < m_iDeposit Then
                     Me.lblMarginAmt.Text = m_iDeposit
@@ -560,7 +560,7 @@ Partial Public Class frmLimitStation
 
             stViewChqImg.DocketNo = ReqID
             g_objMDIMain.ShowActivity("Request for Limit Cancel Request")
-            If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(stViewChqImg), CType(14019, MessageCodes)) = False Then
+            If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(stViewChqImg), MessageCodes.CancelAddLimitReq) = False Then
                 MsgBox("Error in sending Limit Cancel Request")
             End If
         Catch exp As Exception
@@ -580,7 +580,7 @@ Partial Public Class frmLimitStation
                     stViewChqImg = New ViewChqImageReq
                     stViewChqImg.DocketNo = CInt(r("ReqID"))
                     g_objMDIMain.ShowActivity("Request For View Cheque Image")
-                    If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(stViewChqImg), CType(14008, MessageCodes)) = False Then
+                    If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(stViewChqImg), MessageCodes.ImageView) = False Then
                         MsgBox("Error in sending View Cheque Image  Request")
                     End If
                 Else
@@ -758,7 +758,7 @@ Partial Public Class frmLimitStation
 
     Public Sub GetBankName()
         Try
-            If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(New ClientBankInfoReq With {.ClientCode = Me.cmbClientCode.SelectedItem.ToString()}), CType(14005, MessageCodes)) = False Then
+            If SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(New ClientBankInfoReq With {.ClientCode = Me.cmbClientCode.SelectedItem.ToString()}), MessageCodes.BankDetails) = False Then
                 MsgBox("Error in sending Get Bank Details Request")
             End If
         Catch exp As Exception

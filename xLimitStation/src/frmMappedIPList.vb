@@ -81,7 +81,7 @@ Public Class frmMappedIPList
     ''' </summary>
     Private Sub AfterFormload()
         Try
-            If Not SendData2Server(New Byte() {}, CType(14031, MessageCodes)) Then
+            If Not SendData2Server(New Byte() {}, MessageCodes.GETMappedBrIPLIST) Then
 
                 MsgBox("Error In Sending Request To Server")
             Else

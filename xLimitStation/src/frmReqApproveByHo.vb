@@ -83,12 +83,12 @@ Public Class frmReqApproveByHo
                     objRef.ReqLimit.CashBuy = Conv2Sng(xtbMargin.Text.Trim)
                 End If
             End If
-            ' ADD sends 3 and anything else sends 2. The list is DropDownList, so SelectedItem
+            ' ADD sends Addition and anything else sends Reduce. The list is DropDownList, so SelectedItem
             ' matches Text.
             If cmbAddUpdate.SelectedItem.ToString.ToUpper = "ADD" Then
-                objRef.iAdHocLimit = 3
+                objRef.iAdHocLimit = enAdHocType.Addition
             Else
-                objRef.iAdHocLimit = 2
+                objRef.iAdHocLimit = enAdHocType.Reduce
             End If
             ' Requester and approver are the same HO user and the status is Approved at once, so
             ' the request never waits for a separate approval step.
@@ -106,7 +106,7 @@ Public Class frmReqApproveByHo
             Dim b() As Byte = Struct2Bytes(objRef)
             Dim obj As New ReqLimitData
             obj = CType(Bytes2Struct(b, obj.GetType), ReqLimitData)
-            If SendData2Server(Struct2Bytes(objRef), 14024) Then
+            If SendData2Server(Struct2Bytes(objRef), MessageCodes.BothReqApproveByHo) Then
                 MsgBox("Request sent to server")
             Else
                 MsgBox("Error sending Request sent to server")

@@ -70,7 +70,7 @@ Public Class frmSplashScreen
                 If g_objclient.Connect(gblVar.ServerLocalIP, gblVar.Port, True, False, True, True) = False Then
                     MsgBox("Failed to connect to Limit Server")
                 Else
-                    SendData2Server(New Byte() {}, 14038)
+                    SendData2Server(New Byte() {}, MessageCodes.ServerConfig)
                 End If
             Else
                 RequestLogin()

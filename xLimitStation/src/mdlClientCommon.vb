@@ -196,25 +196,25 @@ Public Module mdlClientCommon
         Try
             msgResp = New LimitStructure.mdlStructureServer.ErrorMessage
             msgResp = Bytes2Struct(Bytes2Process, msgResp.GetType())
-            If (msgResp.MsgCode = 14005) Then
+            If (msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.BankDetails) Then
                 If Not g_ofrmLimit Is Nothing AndAlso Not g_ofrmLimit.IsDisposed Then
                     g_ofrmLimit.SetCmbMode()
                 End If
             End If
 
-            If (msgResp.MsgCode = 14030) Then
+            If (msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.LimitUpdationLog) Then
                 If Not g_ofrmLimitUpdationLog Is Nothing AndAlso Not g_ofrmLimitUpdationLog.IsDisposed Then
                     g_ofrmLimitUpdationLog.UpdateTitlePopulateDone()
                 End If
             End If
 
-            If (msgResp.MsgCode = 14032) Then
+            If (msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.ClientCodeManagerMismatch) Then
                 If Not g_ofrmDuplicateMappedIPDetails Is Nothing AndAlso Not g_ofrmDuplicateMappedIPDetails.IsDisposed Then
                     g_ofrmDuplicateMappedIPDetails.UpdateTitlePopulateDone()
                 End If
             End If
 
-            If (msgResp.MsgCode = 14031) Then
+            If (msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.GETMappedBrIPLIST) Then
                 If Not g_ofrmMappedIPList Is Nothing AndAlso Not g_ofrmMappedIPList.IsDisposed Then
                     g_ofrmMappedIPList.UpdateTitlePopulateDone()
                 End If
@@ -222,7 +222,7 @@ Public Module mdlClientCommon
 
             ' The sales MIS report form takes precedence. The exchange-wise report is updated only
             ' when no live sales MIS form exists.
-            If (msgResp.MsgCode = 14047 OrElse msgResp.MsgCode = 14046 OrElse msgResp.MsgCode = 14051) Then
+            If (msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.BrokGridData OrElse msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.GetEntityIds OrElse msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.BrokGridExchWiseData) Then
                 If Not g_ofrmSalesMisReport Is Nothing AndAlso Not g_ofrmSalesMisReport.IsDisposed Then
                     g_ofrmSalesMisReport.UpdateTitlePopulateDone()
                     g_ofrmSalesMisReport.ClearGrid()
@@ -232,21 +232,21 @@ Public Module mdlClientCommon
                 End If
             End If
 
-            If (msgResp.MsgCode = 14049 OrElse msgResp.MsgCode = 14048) Then
+            If (msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.BrokGridDataEntityWise OrElse msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.DesigNationMaster) Then
                 If Not g_ofrmEntityWiseRevenueTracker Is Nothing AndAlso Not g_ofrmEntityWiseRevenueTracker.IsDisposed Then
                     g_ofrmEntityWiseRevenueTracker.UpdateTitlePopulateDone()
                     g_ofrmEntityWiseRevenueTracker.ClearGrid()
                 End If
             End If
 
-            If (msgResp.MsgCode = 14050) Then
+            If (msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.BrokGridDataDateWise) Then
                 If Not g_ofrmDateWiseRevenueTracker Is Nothing AndAlso Not g_ofrmDateWiseRevenueTracker.IsDisposed Then
                     g_ofrmDateWiseRevenueTracker.UpdateTitlePopulateDone()
                     g_ofrmDateWiseRevenueTracker.ClearGrid()
                 End If
             End If
 
-            If (msgResp.MsgCode = 14053) Then
+            If (msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.RMPerf) Then
                 If Not g_ofrmRMPerf Is Nothing AndAlso Not g_ofrmRMPerf.IsDisposed Then
                     g_ofrmRMPerf.UpdateTitlePopulateDone()
                     g_ofrmRMPerf.ClearGrid()
@@ -254,7 +254,7 @@ Public Module mdlClientCommon
             End If
 
             ' Both limit history forms are released, because either may have issued the request.
-            If (msgResp.MsgCode = 14033 OrElse msgResp.MsgCode = 14034 OrElse msgResp.MsgCode = 14035 OrElse msgResp.MsgCode = 14036) Then
+            If (msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.GetLimitHistoryDate OrElse msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.GetHisToricalData OrElse msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.GetLimitHistoryDateWiseCCode OrElse msgResp.MsgCode = LimitStructure.mdlStructureServer.MessageCodes.GetLimitHistoryDateWiseCCodeBP) Then
                 If Not g_ofrmLimitHistory Is Nothing AndAlso Not g_ofrmLimitHistory.IsDisposed Then
                     g_ofrmLimitHistory.UpdateTitlePopulateDone()
                 End If

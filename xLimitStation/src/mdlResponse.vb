@@ -366,19 +366,19 @@ Public Module mdlResponse
             ' for Boolean, and it also returns False after a logged exception.
             If ChqBytes.Length > 0 Then
                 Dim objChqImg As New mdlStructureServer.ChequeImage
-                Dim iTotalpkt As Integer = ChqBytes.Length \ 15000
+                Dim iTotalpkt As Integer = ChqBytes.Length \ mdlStructureServer.ChequeImage.BytesToSend
                 For iCount As Integer = 0 To iTotalpkt
                     objChqImg.DocketNo = iDocketNo
                     ' A new 15000-byte buffer is made for every packet, so bytes from the previous
                     ' chunk do not carry over into the unused end of the last packet.
-                    ReDim objChqImg.ImageData(14999)
+                    ReDim objChqImg.ImageData(mdlStructureServer.ChequeImage.BytesToSend - 1)
                     If iCount < iTotalpkt Then
-                        Array.Copy(ChqBytes, iCount * 15000, objChqImg.ImageData, 0, 15000)
-                        objChqImg.Length = 15000
+                        Array.Copy(ChqBytes, iCount * mdlStructureServer.ChequeImage.BytesToSend, objChqImg.ImageData, 0, mdlStructureServer.ChequeImage.BytesToSend)
+                        objChqImg.Length = mdlStructureServer.ChequeImage.BytesToSend
                         objChqImg.SendComplete = False
                     Else
-                        objChqImg.Length = ChqBytes.Length Mod 15000
-                        Array.Copy(ChqBytes, iCount * 15000, objChqImg.ImageData, 0, objChqImg.Length)
+                        objChqImg.Length = ChqBytes.Length Mod mdlStructureServer.ChequeImage.BytesToSend
+                        Array.Copy(ChqBytes, iCount * mdlStructureServer.ChequeImage.BytesToSend, objChqImg.ImageData, 0, objChqImg.Length)
                         objChqImg.SendComplete = True
                     End If
                     SendData2Server(LimitStructure.mdlCommon.Struct2Bytes(objChqImg), mdlStructureServer.MessageCodes.AddChequeImage)

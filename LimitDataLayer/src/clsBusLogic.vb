@@ -1186,17 +1186,17 @@ Public Class clsBusLogic
     ''' means the queue accepted it; otherwise it means only that a branch ran. The Process subs catch and log their own errors and
     ''' return nothing.
     ''' </summary>
-    Public Function UpdateMSMQReq(ByVal oUpdateStatus As LimitStructure.mdlStructureServer.UpdateStatusHo, ByVal iMSMQType As Short, ByVal sStr As String) As FuncResponse
+    Public Function UpdateMSMQReq(ByVal oUpdateStatus As LimitStructure.mdlStructureServer.UpdateStatusHo, ByVal iMSMQType As Short, ByVal sClientType As String) As FuncResponse
         Dim oRetResponse As New FuncResponse
         Try
             ' "EMK" sends nothing and leaves bStatus False, so UpdateMSMQ counts it as a failed
             ' send. A Nothing client type throws on ToString and also ends with False.
-            If (sStr.ToString.ToUpper = "EMK") Then
-            ElseIf (sStr.ToString.ToUpper = "BPT") Then
+            If (sClientType.ToString.ToUpper = "EMK") Then
+            ElseIf (sClientType.ToString.ToUpper = "BPT") Then
                 m_bQueueSent = False
                 ProcessMSMQVer91XBPT(oUpdateStatus, iMSMQType)
                 oRetResponse.bStatus = m_bQueueSent
-            ElseIf (sStr.ToString.ToUpper = "NIR") Then
+            ElseIf (sClientType.ToString.ToUpper = "NIR") Then
                 ' For "NIR" only type 2 produces a message. Types 1, 3 and 4 report success
                 ' without sending anything.
                 m_bQueueSent = (iMSMQType <> 2)
@@ -1209,7 +1209,7 @@ Public Class clsBusLogic
 
                 End If
                 oRetResponse.bStatus = m_bQueueSent
-            ElseIf (sStr.ToString.ToUpper = "ENR") Then
+            ElseIf (sClientType.ToString.ToUpper = "ENR") Then
                 ' UpdatexNeutrino ignores the type. Every message type routed here repeats the
                 ' same database update, up to four times in one UpdateMSMQ call.
                 UpdatexNeutrino(oUpdateStatus, iMSMQType)  ''Update xNeutrino DB 
@@ -1236,27 +1236,27 @@ Public Class clsBusLogic
     ''' </summary>
     Private Sub ProcessMSMQVer91XBPT(ByVal oUpdateStatus As LimitStructure.mdlStructureServer.UpdateStatusHo, ByVal iMSMQType As Short)
         Try
-            Dim motp As New clsMSMQ
+            Dim oMSMQ As New clsMSMQ
             Dim dealerID As String = ""
-            Dim sTime As Double
+            Dim dDeposit As Double
 
             Dim stLimitUpdate As LimitStructure.mdlStructureServer.MSMQUploadComm
             Dim stLimitUpdate2 As LimitStructure.mdlStructureServer.MSMQUpload
-            If motp.Connectnetz_in(GetMSMQIP(CType(oUpdateStatus.ClientCode.Trim.ToString.Trim, String))) Then
+            If oMSMQ.Connectnetz_in(GetMSMQIP(CType(oUpdateStatus.ClientCode.Trim.ToString.Trim, String))) Then
                 ' Each placeholder occurs once, and String.Replace swaps every occurrence, so each
                 ' Replace fills exactly one field. A placeholder that no branch replaces is sent
                 ' as its literal text.
                 Dim sLimitMsg As String = "2|<DealerID>|<GroupCode>|<Deposit>|||||<Periodicity>|||||<GrExpMult>|-1|<NetExposureMult>|<NetExposure>|-1|-1|-1|-1|-1|-1|0|-1|0.75|<MTMLimit>|<CombLimit>|<InitMgnLimit>|-1|<MaxSingleTrLimit>|<MaxSingleTrQty>|<MinOrderValue>|<MinOrderQty>|<RetainMult>|0|0|<GrossChk>|0|"
 
-                sTime = 0
-                Dim premultiplier As String = String.Empty
+                dDeposit = 0
+                Dim sPeriodicity As String = String.Empty
                 ' Worked example for type 1: client "AB12", group "G1" and M2MLimitCash 5000 give
                 ' a record starting "2|AB12|G1|5000|||||35|".
                 If iMSMQType = 1 Then
-                    premultiplier = CType(33 + 2, String)
-                    ' sTime is the amount written into the <Deposit> field. Type 4 takes
+                    sPeriodicity = CType(33 + 2, String)
+                    ' dDeposit is the amount written into the <Deposit> field. Type 4 takes
                     ' FNOOption, the same amount as type 3.
-                    sTime = oUpdateStatus.AppLimit.M2MLimitCash
+                    dDeposit = oUpdateStatus.AppLimit.M2MLimitCash
                     sLimitMsg = sLimitMsg.Replace("<InitMgnLimit>", "")
                     sLimitMsg = sLimitMsg.Replace("<MaxSingleTrLimit>", "-1")
                     sLimitMsg = sLimitMsg.Replace("<MaxSingleTrQty>", "-1")
@@ -1268,8 +1268,8 @@ Public Class clsBusLogic
                     sLimitMsg = sLimitMsg.Replace("<CombLimit>", "1")
                 ElseIf iMSMQType = 2 Then
 
-                    premultiplier = CType(12 + 4, String)
-                    sTime = oUpdateStatus.AppLimit.M2MlimitFno
+                    sPeriodicity = CType(12 + 4, String)
+                    dDeposit = oUpdateStatus.AppLimit.M2MlimitFno
 
                     sLimitMsg = sLimitMsg.Replace("<InitMgnLimit>", "")
                     sLimitMsg = sLimitMsg.Replace("<MaxSingleTrLimit>", "-1")
@@ -1283,8 +1283,8 @@ Public Class clsBusLogic
 
                 ElseIf iMSMQType = 3 Then    ' FnoOptions
 
-                    premultiplier = CType(33 + 2, String)
-                    sTime = oUpdateStatus.AppLimit.FNOOption
+                    sPeriodicity = CType(33 + 2, String)
+                    dDeposit = oUpdateStatus.AppLimit.FNOOption
                     sLimitMsg = sLimitMsg.Replace("<InitMgnLimit>", CDbl(oUpdateStatus.AppLimit.FNOOption).ToString())
                     sLimitMsg = sLimitMsg.Replace("<MaxSingleTrLimit>", "-1")
                     sLimitMsg = sLimitMsg.Replace("<MaxSingleTrQty>", "-1")
@@ -1295,8 +1295,8 @@ Public Class clsBusLogic
                     sLimitMsg = sLimitMsg.Replace("<RetainMult>", "0")
                     sLimitMsg = sLimitMsg.Replace("<CombLimit>", "1")
                 ElseIf iMSMQType = 4 Then    ' ExposureLimit
-                    premultiplier = CType(1 + 2, String)
-                    sTime = oUpdateStatus.AppLimit.FNOOption
+                    sPeriodicity = CType(1 + 2, String)
+                    dDeposit = oUpdateStatus.AppLimit.FNOOption
                     sLimitMsg = sLimitMsg.Replace("<InitMgnLimit>", "-1")
                     sLimitMsg = sLimitMsg.Replace("<MaxSingleTrLimit>", "-1")
                     sLimitMsg = sLimitMsg.Replace("<MaxSingleTrQty>", "-1")
@@ -1307,7 +1307,7 @@ Public Class clsBusLogic
                     sLimitMsg = sLimitMsg.Replace("<RetainMult>", "0")
                     sLimitMsg = sLimitMsg.Replace("<CombLimit>", "-1")
                 Else
-                    premultiplier = CType(9, String)
+                    sPeriodicity = CType(9, String)
                     sLimitMsg = sLimitMsg.Replace("<MaxSingleTrLimit>", "-1")
                     sLimitMsg = sLimitMsg.Replace("<MaxSingleTrQty>", "-1")
                     sLimitMsg = sLimitMsg.Replace("<MinOrderValue>", "-1")
@@ -1321,11 +1321,11 @@ Public Class clsBusLogic
                 sLimitMsg = sLimitMsg.Replace("<GroupCode>", oUpdateStatus.GroupID.Trim)
                 ' Double.ToString follows the current culture. Under a culture that uses a comma
                 ' as the decimal separator, 2500.5 is written as "2500,5" inside this pipe record.
-                sLimitMsg = sLimitMsg.Replace("<Deposit>", sTime.ToString)
-                sLimitMsg = sLimitMsg.Replace("<Periodicity>", premultiplier.ToString)
+                sLimitMsg = sLimitMsg.Replace("<Deposit>", dDeposit.ToString)
+                sLimitMsg = sLimitMsg.Replace("<Periodicity>", sPeriodicity.ToString)
 
                 sLimitMsg = sLimitMsg.Replace("<GrExpMult>", "-1")
-                sLimitMsg = sLimitMsg.Replace("<GrExpLimit>", (sTime * 1).ToString)
+                sLimitMsg = sLimitMsg.Replace("<GrExpLimit>", (dDeposit * 1).ToString)
 
                 If iMSMQType = 1 Then
                     sLimitMsg = sLimitMsg.Replace("<GrossChk>", "-1")
@@ -1363,7 +1363,7 @@ Public Class clsBusLogic
                     ' a bare "|". The log line is written before Send, so it appears even when the
                     ' send fails.
                     CreateMsMQFile(stLimitUpdate, CType(oUpdateStatus.ClientCode.Trim.ToString(), String) & "|" & dealerID.Trim, CType(oUpdateStatus.GroupID.ToString, String))
-                    m_bQueueSent = motp.Send(b, "LimitUpdate")
+                    m_bQueueSent = oMSMQ.Send(b, "LimitUpdate")
                 Else
                     stLimitUpdate2 = New LimitStructure.mdlStructureServer.MSMQUpload()
                     stLimitUpdate2.MsgHdr.TimeStamp = Now
@@ -1374,7 +1374,7 @@ Public Class clsBusLogic
                     stLimitUpdate2.UploadData = sLimitMsg
                     Dim b() As Byte = LimitStructure.mdlCommon.Struct2Bytes(stLimitUpdate2)
                     CreateMsMQFile(stLimitUpdate2, CType(oUpdateStatus.ClientCode.Trim.ToString(), String) & "|" & dealerID.Trim, CType(oUpdateStatus.GroupID.ToString, String))
-                    m_bQueueSent = motp.Send(b, "LimitUpdate")
+                    m_bQueueSent = oMSMQ.Send(b, "LimitUpdate")
                 End If
             Else
                 ' MsgBox blocks the calling thread until it is dismissed. The text shows the class
@@ -1399,8 +1399,8 @@ Public Class clsBusLogic
         ' the error.
         LimitUpdates = New LimitStructure.mdlStructureLimit.LIMITUPDATE1
         Try
-            Dim motp As New clsMSMQ
-            Dim b As Boolean = motp.ConnectOrderResponse(GetMSMQIP(oUpdateStatus.ClientCode.Trim.ToString()))
+            Dim oMSMQ As New clsMSMQ
+            Dim b As Boolean = oMSMQ.ConnectOrderResponse(GetMSMQIP(oUpdateStatus.ClientCode.Trim.ToString()))
             Dim filename As String = ""
             If b Then
 
@@ -1468,7 +1468,7 @@ Public Class clsBusLogic
                 filename = CreateMsMQFile(LimitUpdates, "MsMqCorrect.txt", oUpdateStatus.DocketNo, oUpdateStatus.ClientCode.ToString)
                 oRetResponse.oRetObject = filename
 
-                Dim b1 As Boolean = motp.Send(LimitStructure.mdlCommon.Struct2Bytes(LimitUpdates), "LimitUpdate")
+                Dim b1 As Boolean = oMSMQ.Send(LimitStructure.mdlCommon.Struct2Bytes(LimitUpdates), "LimitUpdate")
 
                 ' If the connection fails, bStatus stays False and oRetObject stays Nothing.
                 If b1 Then
@@ -1496,24 +1496,24 @@ Public Class clsBusLogic
     ''' </summary>
     Private Sub ProcessMSMQVer91XC(ByVal oUpdateStatus As LimitStructure.mdlStructureServer.UpdateStatusHo, ByVal iMSMQType As Short)
         Try
-            Dim motp As New clsMSMQ
-            Dim stTime As Double
-            If motp.Connectnetz_in(GetMSMQIP(oUpdateStatus.ClientCode.Trim.ToString)) Then     'FOR LIMIT REQ MSMQ 
+            Dim oMSMQ As New clsMSMQ
+            Dim dDeposit As Double
+            If oMSMQ.Connectnetz_in(GetMSMQIP(oUpdateStatus.ClientCode.Trim.ToString)) Then     'FOR LIMIT REQ MSMQ 
                 Dim sLimitMsg As String = "2|<DealerID>|<GroupCode>|<Deposit>|||||<Periodicity>|||||<GrExpMult>|-1|-1|-1|-1|-1|-1|-1|-1|-1|-1|-1|-1|<MTMLimit>|-1|<InitMgnLimit>|-1|-1|-1|-1|-1|<RetainMult>|0|0|<GrossChk>|"
 
-                stTime = oUpdateStatus.AppLimit.DepositFno
+                dDeposit = oUpdateStatus.AppLimit.DepositFno
 
                 sLimitMsg = sLimitMsg.Replace("<DealerID>", oUpdateStatus.ClientCode.Trim)
                 sLimitMsg = sLimitMsg.Replace("<GroupCode>", oUpdateStatus.GroupID.Trim)
-                sLimitMsg = sLimitMsg.Replace("<Deposit>", stTime.ToString)
+                sLimitMsg = sLimitMsg.Replace("<Deposit>", dDeposit.ToString)
                 sLimitMsg = sLimitMsg.Replace("<Periodicity>", CType(16, String))
 
                 sLimitMsg = sLimitMsg.Replace("<RetainMult>", CInt(1).ToString())
 
                 sLimitMsg = sLimitMsg.Replace("<GrExpMult>", "-1")
-                sLimitMsg = sLimitMsg.Replace("<GrExpLimit>", (stTime * 1).ToString)
+                sLimitMsg = sLimitMsg.Replace("<GrExpLimit>", (dDeposit * 1).ToString)
                 sLimitMsg = sLimitMsg.Replace("<GrossChk>", "0")
-                sLimitMsg = sLimitMsg.Replace("<MTMLimit>", stTime.ToString)
+                sLimitMsg = sLimitMsg.Replace("<MTMLimit>", dDeposit.ToString)
                 sLimitMsg = sLimitMsg.Replace("<InitMgnLimit>", CDbl(oUpdateStatus.AppLimit.M2MLimitCash).ToString())
 
                 Dim stLimitUpdate2 As LimitStructure.mdlStructureServer.MSMQUpload = New LimitStructure.mdlStructureServer.MSMQUpload()
@@ -1527,7 +1527,7 @@ Public Class clsBusLogic
                 ' The "--C" suffix sets these lines apart from the E-segment records written to
                 ' the same daily file.
                 CreateMsMQFileForEvlaLia(stLimitUpdate2, CType(oUpdateStatus.ClientCode.Trim.ToString() & "--C", String), CType(oUpdateStatus.GroupID.ToString, String))
-                Dim bSend As Boolean = motp.Send(b, "LimitUpdate")
+                Dim bSend As Boolean = oMSMQ.Send(b, "LimitUpdate")
                 m_bQueueSent = bSend
                 If bSend = True Then
 
@@ -1551,28 +1551,28 @@ Public Class clsBusLogic
     ''' </summary>
     Private Sub ProcessMSMQVer91X(ByVal oUpdateStatus As LimitStructure.mdlStructureServer.UpdateStatusHo, ByVal iMSMQType As Short)
         Try
-            Dim motp As New clsMSMQ
+            Dim oMSMQ As New clsMSMQ
             ' A failed connection is silent here: there is no message box and no log entry.
-            If motp.Connectnetz_in(GetMSMQIP(oUpdateStatus.ClientCode.Trim.ToString)) Then     'FOR LIMIT REQ MSMQ 
+            If oMSMQ.Connectnetz_in(GetMSMQIP(oUpdateStatus.ClientCode.Trim.ToString)) Then     'FOR LIMIT REQ MSMQ 
                 Dim sLimitMsg As String = "<OpCode>|<DealerID>|<GroupCode>|<Periodicity>|<Deposit>"
-                Dim iCashExchange As String = String.Empty
-                Dim stTime As Double
-                stTime = oUpdateStatus.AppLimit.M2MLimitCash
+                Dim sPeriodicity As String = String.Empty
+                Dim dDeposit As Double
+                dDeposit = oUpdateStatus.AppLimit.M2MLimitCash
                 ' CInt rounds halves to the nearest even number, so an iAdHocLimit of 2.5 becomes
                 ' op code 2 and 3.5 becomes 4.
                 sLimitMsg = sLimitMsg.Replace("<OpCode>", CStr(CInt(oUpdateStatus.iAdHocLimit)).Trim)
                 sLimitMsg = sLimitMsg.Replace("<DealerID>", oUpdateStatus.ClientCode.Trim)
                 sLimitMsg = sLimitMsg.Replace("<GroupCode>", oUpdateStatus.GroupID.Trim)
-                sLimitMsg = sLimitMsg.Replace("<Deposit>", stTime.ToString)
+                sLimitMsg = sLimitMsg.Replace("<Deposit>", dDeposit.ToString)
                 ' If Segment is neither "E" nor "C", the periodicity field is left empty.
                 ' UpdateMSMQReq calls this only when Segment is "E".
                 If (oUpdateStatus.Segment.Trim = "E") Then
-                    iCashExchange = "35"
+                    sPeriodicity = "35"
                 End If
                 If (oUpdateStatus.Segment.Trim = "C") Then
-                    iCashExchange = "16"
+                    sPeriodicity = "16"
                 End If
-                sLimitMsg = sLimitMsg.Replace("<Periodicity>", iCashExchange)
+                sLimitMsg = sLimitMsg.Replace("<Periodicity>", sPeriodicity)
                 Dim stLimitUpdate2 As LimitStructure.mdlStructureServer.MSMQUpload = New LimitStructure.mdlStructureServer.MSMQUpload()
                 stLimitUpdate2.MsgHdr.TimeStamp = Now
                 stLimitUpdate2.MsgHdr.MsgCode = 30235
@@ -1582,7 +1582,7 @@ Public Class clsBusLogic
                 stLimitUpdate2.UploadData = sLimitMsg
                 Dim b() As Byte = LimitStructure.mdlCommon.Struct2Bytes(stLimitUpdate2)
                 CreateMsMQFileForEvlaLia(stLimitUpdate2, CType(oUpdateStatus.ClientCode.Trim.ToString(), String), CType(oUpdateStatus.GroupID.ToString, String))
-                Dim bSend As Boolean = motp.Send(b, "LimitUpdate")
+                Dim bSend As Boolean = oMSMQ.Send(b, "LimitUpdate")
                 m_bQueueSent = bSend
                 If bSend = True Then
 

@@ -749,9 +749,9 @@ Public Class FrmTBGrid
             ' read here for every row. This event fires only while FetchRowStyles is True.
             Dim strStatus As String = ctbtest.Columns("Status").CellText(e.Row).ToString
             Dim Category As String = ctbtest.Columns("ClientCategory").CellText(e.Row).ToString
-            Dim colorApp As Color = Color.FromArgb(230, 122, 92)
-            Dim colorReq As Color = Color.FromArgb(195, 212, 227)
-            Dim colorPartApp As Color = Color.FromArgb(185, 209, 97)
+            Dim colorRejected As Color = Color.FromArgb(230, 122, 92)
+            Dim colorPartlyApproved As Color = Color.FromArgb(195, 212, 227)
+            Dim colorApproved As Color = Color.FromArgb(185, 209, 97)
             ' Pending rows are coloured by client category S, A or F; any other category keeps the
             ' default colour. Approved, PartlyApproved and Rejected rows are coloured by status
             ' alone.
@@ -765,14 +765,14 @@ Public Class FrmTBGrid
                 e.CellStyle.BackColor = Color.Green
             End If
             If strStatus.ToString = eStatus.Approved.ToString Then
-                e.CellStyle.BackColor = colorPartApp
+                e.CellStyle.BackColor = colorApproved
 
             End If
             If strStatus.ToString = eStatus.PartlyApproved.ToString Then
-                e.CellStyle.BackColor = colorReq
+                e.CellStyle.BackColor = colorPartlyApproved
             End If
             If strStatus.ToString = eStatus.Rejected.ToString Then
-                e.CellStyle.BackColor = colorApp
+                e.CellStyle.BackColor = colorRejected
             End If
 
         Catch Ex As Exception

@@ -86,9 +86,9 @@ Public Class frmIndLimitReq
 
     Private Sub AfterFormload()
         Try
-            Dim clr As Color = Color.FromArgb(230, 122, 92)
-            Dim clr5 As Color = Color.FromArgb(195, 212, 227)
-            Dim clr7 As Color = Color.FromArgb(185, 209, 97)
+            Dim clrRejected As Color = Color.FromArgb(230, 122, 92)
+            Dim clrPartlyApproved As Color = Color.FromArgb(195, 212, 227)
+            Dim clrApproved As Color = Color.FromArgb(185, 209, 97)
             With Me.cfgIndLimitAppGrid
                 Dim csStyle As C1.Win.C1FlexGrid.CellStyle
 
@@ -96,15 +96,15 @@ Public Class frmIndLimitReq
                 ' look them up by name.
                 csStyle = .Styles.Add("Approved", .Styles("Normal"))
                 csStyle.ForeColor = Color.Black
-                csStyle.BackColor = clr7
+                csStyle.BackColor = clrApproved
 
                 csStyle = .Styles.Add("PartlyApproved", .Styles("Normal"))
                 csStyle.ForeColor = Color.Black
-                csStyle.BackColor = clr5
+                csStyle.BackColor = clrPartlyApproved
 
                 csStyle = .Styles.Add("Rejected", .Styles("Normal"))
                 csStyle.ForeColor = Color.Black
-                csStyle.BackColor = clr
+                csStyle.BackColor = clrRejected
 
                 Call UpdateTitlePopulatingData()
 

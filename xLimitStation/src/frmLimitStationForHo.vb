@@ -281,17 +281,17 @@ Public Class frmLimitStationForHo
             Me.chkPending.Checked = True
             ' Style names match the status names. The populate methods and UpdateApprovalLimit
             ' look styles up by these names. Each style starts as a copy of Normal.
-            Dim stPending As C1.Win.C1FlexGrid.CellStyle = cfgViewAllLimit.Styles.Add("Approved", cfgViewAllLimit.Styles("Normal"))
-            stPending.ForeColor = System.Drawing.Color.Black
-            stPending.BackColor = System.Drawing.Color.Yellow
+            Dim csApproved As C1.Win.C1FlexGrid.CellStyle = cfgViewAllLimit.Styles.Add("Approved", cfgViewAllLimit.Styles("Normal"))
+            csApproved.ForeColor = System.Drawing.Color.Black
+            csApproved.BackColor = System.Drawing.Color.Yellow
 
-            Dim stApp As C1.Win.C1FlexGrid.CellStyle = cfgViewAllLimit.Styles.Add("PartlyApproved", cfgViewAllLimit.Styles("Normal"))
-            stApp.ForeColor = System.Drawing.Color.Black
-            stApp.BackColor = System.Drawing.Color.YellowGreen
+            Dim csPartlyApproved As C1.Win.C1FlexGrid.CellStyle = cfgViewAllLimit.Styles.Add("PartlyApproved", cfgViewAllLimit.Styles("Normal"))
+            csPartlyApproved.ForeColor = System.Drawing.Color.Black
+            csPartlyApproved.BackColor = System.Drawing.Color.YellowGreen
 
-            Dim stAck As C1.Win.C1FlexGrid.CellStyle = cfgViewAllLimit.Styles.Add("Rejected", cfgViewAllLimit.Styles("Normal"))
-            stAck.ForeColor = System.Drawing.Color.Black
-            stAck.BackColor = System.Drawing.Color.Red
+            Dim csRejected As C1.Win.C1FlexGrid.CellStyle = cfgViewAllLimit.Styles.Add("Rejected", cfgViewAllLimit.Styles("Normal"))
+            csRejected.ForeColor = System.Drawing.Color.Black
+            csRejected.BackColor = System.Drawing.Color.Red
 
             Dim olist = g_objLimitReqs.GetAllLimits
 
@@ -444,7 +444,7 @@ Public Class frmLimitStationForHo
                 ' The expression above has already hidden detail rows, because Created and empty
                 ' match no box; this block can only show them. CInt of a missing UserData gives 0.
                 If CType(gr.Item(cSTATUS), Object).ToString = eStatus.Created.ToString OrElse CType(gr.Item(cSTATUS), Object).ToString = "" Then
-                    Dim strStatus As String = FilterGridOnUserData(CInt(gr.UserData))
+                    Dim strStatus As String = GetRequestStatus(CInt(gr.UserData))
                     If strStatus = eStatus.Pending.ToString AndAlso blnPending Then
                         gr.Visible = True
                     ElseIf strStatus = eStatus.Approved.ToString AndAlso blnApproved Then
@@ -464,7 +464,7 @@ Public Class frmLimitStationForHo
     ''' Returns an empty string when the key is absent or on error. Empty matches no box, so the row
     ''' stays hidden.
     ''' </summary>
-    Private Function FilterGridOnUserData(ByVal iUserdata As Integer) As String
+    Private Function GetRequestStatus(ByVal iUserdata As Integer) As String
 
         Dim strStatus As String = String.Empty
         Try
@@ -732,19 +732,19 @@ Public Class frmLimitStationForHo
 
             Dim row As C1.Win.C1FlexGrid.Row = Me.cfgViewAllLimit.Rows(Me.cfgViewAllLimit.RowSel)
 
-            Dim ReturnBytes8Server As New mdlStructureServer.UpdateStatusHo
+            Dim stUpdateStatus As New mdlStructureServer.UpdateStatusHo
             Dim blnRejectCheck As Boolean = False
             Dim strGroupID As String
             strGroupID = g_objLimitReqs.GetGroupID(CStr(row.Item(cCLIENTCODE)))
             Dim fTotalLimit As Single = Conv2Sng(row.Item(cAPPCASHBUY)) + Conv2Sng(row.Item(cAPPCASHSELL)) + Conv2Sng(row.Item("AppM2MLimitCash")) + Conv2Sng(row.Item(cAPPFNOEXPOSURE)) + Conv2Sng(row.Item(cAPPFNOOPTION)) + Conv2Sng(row.Item("AppM2MLimitFNO")) + Conv2Sng(row.Item("AppCashMargin")) + Conv2Sng(row.Item("AppMarginFNO"))
             ' The status is read from the cell text. F-key values are enum members, and their
             ' ToString gives the same names.
-            ReturnBytes8Server.status = GetStatus(row.Item(cSTATUS).ToString)
-            ReturnBytes8Server.ClientCode = CStr(row.Item(cCLIENTCODE))
-            ReturnBytes8Server.ReqIDClient = Conv2Int(row.Item(cCLIENTREQID))
+            stUpdateStatus.status = GetStatus(row.Item(cSTATUS).ToString)
+            stUpdateStatus.ClientCode = CStr(row.Item(cCLIENTCODE))
+            stUpdateStatus.ReqIDClient = Conv2Int(row.Item(cCLIENTREQID))
             ' Unlike the other two branches, a negative figure here shows the message but leaves
             ' the chosen status in the cell.
-            If ReturnBytes8Server.status = eStatus.Approved Then
+            If stUpdateStatus.status = eStatus.Approved Then
 
                 If ((Conv2Sng(row.Item(cAPPCASHBUY)) >= 0) AndAlso (Conv2Sng(row.Item(cAPPCASHSELL)) >= 0)) Then
                     If (Conv2Sng(row.Item("AppM2MLimitCash")) >= 0) Then
@@ -753,23 +753,23 @@ Public Class frmLimitStationForHo
                             If (Conv2Sng(row.Item(cAPPFNOOPTION)) >= 0 AndAlso Conv2Sng(row.Item("AppM2MLimitFNO")) >= 0 AndAlso Conv2Sng(row.Item("AppCashMargin")) >= 0 AndAlso Conv2Sng(row.Item("AppMarginFNO")) >= 0) Then
 
 
-                                ReturnBytes8Server.DocketNo = Conv2Int(row.Item(cREQID))
-                                ReturnBytes8Server.AppLimit.CashBuy = Conv2Sng(row.Item(cAPPCASHBUY))
-                                ReturnBytes8Server.AppLimit.CashSell = Conv2Sng(row.Item(cAPPCASHSELL))
-                                ReturnBytes8Server.AppLimit.M2MLimitCash = Conv2Sng(row.Item("AppM2MLimitCash"))
-                                ReturnBytes8Server.AppLimit.M2MlimitFno = Conv2Sng(row.Item("AppM2MLimitFNO"))
+                                stUpdateStatus.DocketNo = Conv2Int(row.Item(cREQID))
+                                stUpdateStatus.AppLimit.CashBuy = Conv2Sng(row.Item(cAPPCASHBUY))
+                                stUpdateStatus.AppLimit.CashSell = Conv2Sng(row.Item(cAPPCASHSELL))
+                                stUpdateStatus.AppLimit.M2MLimitCash = Conv2Sng(row.Item("AppM2MLimitCash"))
+                                stUpdateStatus.AppLimit.M2MlimitFno = Conv2Sng(row.Item("AppM2MLimitFNO"))
 
-                                ReturnBytes8Server.AppLimit.MarginCash = Conv2Sng(row.Item("AppCashMargin"))
-                                ReturnBytes8Server.AppLimit.MarginFno = Conv2Sng(row.Item("AppMarginFNO"))
+                                stUpdateStatus.AppLimit.MarginCash = Conv2Sng(row.Item("AppCashMargin"))
+                                stUpdateStatus.AppLimit.MarginFno = Conv2Sng(row.Item("AppMarginFNO"))
 
-                                ReturnBytes8Server.AppLimit.FNOExposure = Conv2Sng(row.Item(cAPPFNOEXPOSURE))
-                                ReturnBytes8Server.AppLimit.FNOOption = Conv2Sng(row.Item(cAPPFNOOPTION))
-                                ReturnBytes8Server.ApproveBy = gblVar.UserID.ToString()
-                                ReturnBytes8Server.GroupID = strGroupID
+                                stUpdateStatus.AppLimit.FNOExposure = Conv2Sng(row.Item(cAPPFNOEXPOSURE))
+                                stUpdateStatus.AppLimit.FNOOption = Conv2Sng(row.Item(cAPPFNOOPTION))
+                                stUpdateStatus.ApproveBy = gblVar.UserID.ToString()
+                                stUpdateStatus.GroupID = strGroupID
                                 ' After a good send the status is not Pending, so the row locks. A
                                 ' failed send resets it to Pending so it can be submitted again.
                                 ' The row colour changes only in UpdateApprovalLimit.
-                                If SendData2Server(Struct2Bytes(ReturnBytes8Server), MessageCodes.UpdateStatusByHo) Then
+                                If SendData2Server(Struct2Bytes(stUpdateStatus), MessageCodes.UpdateStatusByHo) Then
                                     row.AllowEditing = (row.Item(cSTATUS).ToString = eStatus.Pending.ToString)
                                 Else
                                     row.Item(cSTATUS) = eStatus.Pending.ToString
@@ -790,7 +790,7 @@ Public Class frmLimitStationForHo
                     MsgBox("Amont Can not be Negative.Enter Amount Again")
 
                 End If
-            ElseIf ReturnBytes8Server.status = eStatus.PartlyApproved Then
+            ElseIf stUpdateStatus.status = eStatus.PartlyApproved Then
 
                 If ((Conv2Sng(row.Item(cAPPCASHBUY)) >= 0) AndAlso (Conv2Sng(row.Item(cAPPCASHSELL)) >= 0)) Then
                     If (Conv2Sng(row.Item("AppM2MLimitCash")) >= 0) Then
@@ -801,20 +801,20 @@ Public Class frmLimitStationForHo
                             If (Conv2Sng(row.Item(cAPPFNOOPTION)) >= 0 AndAlso Conv2Sng(row.Item("AppM2MLimitFNO")) >= 0 AndAlso Conv2Sng(row.Item("AppCashMargin")) >= 0 AndAlso Conv2Sng(row.Item("AppMarginFNO")) >= 0) Then
 
 
-                                ReturnBytes8Server.DocketNo = Conv2Int(row.Item(cREQID))
-                                ReturnBytes8Server.AppLimit.CashBuy = Conv2Sng(row.Item(cAPPCASHBUY))
-                                ReturnBytes8Server.AppLimit.CashSell = Conv2Sng(row.Item(cAPPCASHSELL))
-                                ReturnBytes8Server.AppLimit.M2MLimitCash = Conv2Sng(row.Item("AppM2MLimitCash"))
-                                ReturnBytes8Server.AppLimit.M2MlimitFno = Conv2Sng(row.Item("AppM2MLimitFNO"))
+                                stUpdateStatus.DocketNo = Conv2Int(row.Item(cREQID))
+                                stUpdateStatus.AppLimit.CashBuy = Conv2Sng(row.Item(cAPPCASHBUY))
+                                stUpdateStatus.AppLimit.CashSell = Conv2Sng(row.Item(cAPPCASHSELL))
+                                stUpdateStatus.AppLimit.M2MLimitCash = Conv2Sng(row.Item("AppM2MLimitCash"))
+                                stUpdateStatus.AppLimit.M2MlimitFno = Conv2Sng(row.Item("AppM2MLimitFNO"))
 
-                                ReturnBytes8Server.AppLimit.MarginCash = Conv2Sng(row.Item("AppCashMargin"))
-                                ReturnBytes8Server.AppLimit.MarginFno = Conv2Sng(row.Item("AppMarginFNO"))
+                                stUpdateStatus.AppLimit.MarginCash = Conv2Sng(row.Item("AppCashMargin"))
+                                stUpdateStatus.AppLimit.MarginFno = Conv2Sng(row.Item("AppMarginFNO"))
 
-                                ReturnBytes8Server.AppLimit.FNOExposure = Conv2Sng(row.Item(cAPPFNOEXPOSURE))
-                                ReturnBytes8Server.AppLimit.FNOOption = Conv2Sng(row.Item(cAPPFNOOPTION))
-                                ReturnBytes8Server.ApproveBy = gblVar.UserID.ToString()
-                                ReturnBytes8Server.GroupID = strGroupID
-                                If SendData2Server(Struct2Bytes(ReturnBytes8Server), MessageCodes.UpdateStatusByHo) Then
+                                stUpdateStatus.AppLimit.FNOExposure = Conv2Sng(row.Item(cAPPFNOEXPOSURE))
+                                stUpdateStatus.AppLimit.FNOOption = Conv2Sng(row.Item(cAPPFNOOPTION))
+                                stUpdateStatus.ApproveBy = gblVar.UserID.ToString()
+                                stUpdateStatus.GroupID = strGroupID
+                                If SendData2Server(Struct2Bytes(stUpdateStatus), MessageCodes.UpdateStatusByHo) Then
                                     row.AllowEditing = (row.Item(cSTATUS).ToString = eStatus.Pending.ToString)
                                 Else
                                     row.Item(cSTATUS) = eStatus.Pending.ToString
@@ -836,7 +836,7 @@ Public Class frmLimitStationForHo
                     row.Item(cSTATUS) = eStatus.Pending.ToString
                 End If
 
-            ElseIf ReturnBytes8Server.status = eStatus.Rejected Then
+            ElseIf stUpdateStatus.status = eStatus.Rejected Then
                 ' The figures are still checked here even though only zeros are sent.
                 If ((Conv2Sng(row.Item(cAPPCASHBUY)) >= 0) AndAlso (Conv2Sng(row.Item(cAPPCASHSELL)) >= 0)) Then
                     If (Conv2Sng(row.Item("AppM2MLimitCash")) >= 0) Then
@@ -845,23 +845,23 @@ Public Class frmLimitStationForHo
                             If (Conv2Sng(row.Item(cAPPFNOOPTION)) >= 0 AndAlso Conv2Sng(row.Item("AppM2MLimitFNO")) >= 0 AndAlso Conv2Sng(row.Item("AppCashMargin")) >= 0 AndAlso Conv2Sng(row.Item("AppMarginFNO")) >= 0) Then
 
 
-                                ReturnBytes8Server.DocketNo = Conv2Int(row.Item(cREQID))
+                                stUpdateStatus.DocketNo = Conv2Int(row.Item(cREQID))
                                 ' A rejection sends zero for every limit, whatever the grid shows.
-                                ReturnBytes8Server.AppLimit.CashBuy = 0
-                                ReturnBytes8Server.AppLimit.CashSell = 0
-                                ReturnBytes8Server.AppLimit.M2MLimitCash = 0
-                                ReturnBytes8Server.AppLimit.M2MlimitFno = 0
+                                stUpdateStatus.AppLimit.CashBuy = 0
+                                stUpdateStatus.AppLimit.CashSell = 0
+                                stUpdateStatus.AppLimit.M2MLimitCash = 0
+                                stUpdateStatus.AppLimit.M2MlimitFno = 0
 
-                                ReturnBytes8Server.AppLimit.MarginCash = 0
-                                ReturnBytes8Server.AppLimit.MarginFno = 0
+                                stUpdateStatus.AppLimit.MarginCash = 0
+                                stUpdateStatus.AppLimit.MarginFno = 0
 
 
-                                ReturnBytes8Server.AppLimit.FNOExposure = 0
-                                ReturnBytes8Server.AppLimit.FNOOption = 0
-                                ReturnBytes8Server.ApproveBy = gblVar.UserID.ToString()
-                                ReturnBytes8Server.GroupID = strGroupID
+                                stUpdateStatus.AppLimit.FNOExposure = 0
+                                stUpdateStatus.AppLimit.FNOOption = 0
+                                stUpdateStatus.ApproveBy = gblVar.UserID.ToString()
+                                stUpdateStatus.GroupID = strGroupID
 
-                                If SendData2Server(Struct2Bytes(ReturnBytes8Server), MessageCodes.UpdateStatusByHo) Then
+                                If SendData2Server(Struct2Bytes(stUpdateStatus), MessageCodes.UpdateStatusByHo) Then
                                     row.AllowEditing = (row.Item(cSTATUS).ToString = eStatus.Pending.ToString)
                                 Else
                                     row.Item(cSTATUS) = eStatus.Pending.ToString

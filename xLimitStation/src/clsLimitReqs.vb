@@ -553,7 +553,6 @@ Public Class clsLimitReqs
             ' key 0. An unknown client leaves an empty table here, which ends in 0.
             If m_iCount = 0 Then
                 Dim stInitData As LimitStructure.mdlStructureServer.InitLimitData = m_hshTable.Item(0)
-                stInitData = m_hshTable.Item(0)
                 Return CLng(stInitData.InitLimit.M2MLimitCash)
             Else
                 ' CLng rounds to a whole number, halves to even, before the result goes back
@@ -589,7 +588,6 @@ Public Class clsLimitReqs
             End If
             If m_iCount = 0 Then
                 Dim stInitData As LimitStructure.mdlStructureServer.InitLimitData = m_hshTable.Item(0)
-                stInitData = m_hshTable.Item(0)
                 Return CLng(stInitData.InitLimit.M2MlimitFno)
             Else
                 Return CLng(m_sssort.GetByIndex(m_sssort.Count - 1))
@@ -623,7 +621,6 @@ Public Class clsLimitReqs
             End If
             If m_iCount = 0 Then
                 Dim stInitData As LimitStructure.mdlStructureServer.InitLimitData = m_hshTable.Item(0)
-                stInitData = m_hshTable.Item(0)
                 Return CLng(stInitData.InitLimit.FNOExposure)
             Else
                 Return CLng(m_sssort.GetByIndex(m_sssort.Count - 1))
@@ -658,7 +655,6 @@ Public Class clsLimitReqs
             End If
             If m_iCount = 0 Then
                 Dim stInitData As LimitStructure.mdlStructureServer.InitLimitData = m_hshTable.Item(0)
-                stInitData = m_hshTable.Item(0)
                 Return CLng(stInitData.InitLimit.FNOOption)
             Else
                 Return CLng(m_sssort.GetByIndex(m_sssort.Count - 1))
@@ -691,7 +687,6 @@ Public Class clsLimitReqs
             End If
             If m_iCount = 0 Then
                 Dim stInitData As LimitStructure.mdlStructureServer.InitLimitData = m_hshTable.Item(0)
-                stInitData = m_hshTable.Item(0)
                 Return CLng(stInitData.InitLimit.MarginFno)
             Else
                 Return CLng(m_sssort.GetByIndex(m_sssort.Count - 1))
@@ -724,7 +719,6 @@ Public Class clsLimitReqs
             End If
             If m_iCount = 0 Then
                 Dim stInitData As LimitStructure.mdlStructureServer.InitLimitData = m_hshTable.Item(0)
-                stInitData = m_hshTable.Item(0)
                 Return CLng(stInitData.InitLimit.MarginCash)
             Else
                 Return CLng(m_sssort.GetByIndex(m_sssort.Count - 1))
@@ -786,9 +780,7 @@ Public Class clsLimitReqs
                 If htTemp.Contains(ReqIDClient) Then
                     stReq = htTemp.Item(ReqIDClient)
                     arlreq.Add(stReq.LimitReq.BranchRemarks.Trim())
-                    stReq = htTemp.Item(ReqIDClient)
                     arlreq.Add(stReq.LimitReq.RequestMode)
-                    stReq = htTemp.Item(ReqIDClient)
                     arlreq.Add(stReq.LimitReq.iReqDateTime)
                 End If
             End If

@@ -1527,13 +1527,7 @@ Public Class clsBusLogic
                 ' The "--C" suffix sets these lines apart from the E-segment records written to
                 ' the same daily file.
                 CreateMsMQFileForEvlaLia(stLimitUpdate2, CType(oUpdateStatus.ClientCode.Trim.ToString() & "--C", String), CType(oUpdateStatus.GroupID.ToString, String))
-                Dim bSend As Boolean = oMSMQ.Send(b, "LimitUpdate")
-                m_bQueueSent = bSend
-                If bSend = True Then
-
-                Else
-
-                End If
+                m_bQueueSent = oMSMQ.Send(b, "LimitUpdate")
 
             Else
                 MsgBox("Failed to connect to MSMQ on " & g_MSMQIP, MsgBoxStyle.Information, "Contoso Limit Desk")
@@ -1582,13 +1576,7 @@ Public Class clsBusLogic
                 stLimitUpdate2.UploadData = sLimitMsg
                 Dim b() As Byte = LimitStructure.mdlCommon.Struct2Bytes(stLimitUpdate2)
                 CreateMsMQFileForEvlaLia(stLimitUpdate2, CType(oUpdateStatus.ClientCode.Trim.ToString(), String), CType(oUpdateStatus.GroupID.ToString, String))
-                Dim bSend As Boolean = oMSMQ.Send(b, "LimitUpdate")
-                m_bQueueSent = bSend
-                If bSend = True Then
-
-                Else
-
-                End If
+                m_bQueueSent = oMSMQ.Send(b, "LimitUpdate")
 
             Else
 

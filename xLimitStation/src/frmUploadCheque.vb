@@ -49,10 +49,6 @@ Public Class frmUploadCheque
 
             bw.Write(ImageData)
             bw.Flush()
-            bw.Close()
-            fl.Close()
-            bw = Nothing
-            fl.Dispose()
 
         Catch excp As Exception
             ErrorLog(excp)

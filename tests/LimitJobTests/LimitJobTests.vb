@@ -74,6 +74,18 @@ Public Class LimitJobTests
             Assert.Equal("Limit Availed :" & (900000 - lLeft), Ui.Get(Function() Ctl(Of ToolStripItem)(f, "tlpLimitAvailed").Text))
             ' A click on the tick removes the image and shows the removed mark.
             Ui.Run(Sub() CallPrivate(f, "picImageUploaded_Click", Nothing, EventArgs.Empty))
+            ' For an SHI desk a segment switch brings that segment's deposit (NIR01: cash 60000, commodity 30000).
+            Ui.Run(Sub()
+                       g_ClientType = "SHI"
+                       Try
+                           Ctl(Of RadioButton)(f, "radEquity").Checked = True
+                           Ctl(Of Control)(f, "xtbLimitAmount").Text = "1000"
+                           Ctl(Of RadioButton)(f, "radCommodity").Checked = True
+                       Finally
+                           g_ClientType = "BPT"
+                       End Try
+                   End Sub)
+            Assert.Equal("30000", Ui.Get(Function() Ctl(Of Label)(f, "lblMorningLimit").Text))
         End Using
     End Sub
 
@@ -141,6 +153,52 @@ Public Class LimitJobTests
             Assert.Equal(3S, req.iAdHocLimit)
             Assert.Equal(25000.0F, req.ReqLimit.CashBuy)
             Assert.True(Ui.WaitFor(Function() Ui.Shown.Contains("Request sent to server")))
+            ' Commodity straight to Options brings the options deposit (ENR01: commodity 100000, options 0).
+            Ui.Run(Sub()
+                       Ctl(Of ComboBox)(f, "cmbClientCode").SelectedItem = "ENR01"
+                       Ctl(Of RadioButton)(f, "radCommodity").Checked = True
+                       Ctl(Of RadioButton)(f, "radOptions").Checked = True
+                   End Sub)
+            Assert.Equal("0", Ui.Get(Function() Ctl(Of Label)(f, "lblDepositAmt").Text))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' HO: Approve Limit Requests checks every ticked row against the user's limit (HO01: 18000000
+    ''' on no deposit) before anything is sent; an options row shows the options deposit; an
+    ''' approval of an eight-digit docket reaches its row.
+    ''' </summary>
+    <Fact>
+    Public Sub ApproveLimitRequestsChecksEveryTickedRowAndTakesTheApproval()
+        Client.LoginAs(m_fx, "HO01", "ho123")
+        Using br As New Peer(m_fx.LimitPort, "BR01", "branch123")
+            Dim f As FrmTBGrid = OpenFromMenu("mnuApproveLimit", Function() g_ofrmTBGrid)
+            Dim reqAbove As ReqLimitData = SendRequest(br, "EMK01", 20000000)
+            Dim reqWithin As ReqLimitData = SendRequest(br, "BPT01", 30000)
+            Dim dt As Data.DataTable = CType(f.GetType.GetField("m_dt", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), Data.DataTable)
+            Dim grid As C1.Win.C1TrueDBGrid.C1TrueDBGrid = Ctl(Of C1.Win.C1TrueDBGrid.C1TrueDBGrid)(f, "ctbtest")
+            Dim rowOf = Function(iDocket As Integer) Enumerable.Range(0, grid.Splits(0).Rows.Count).First(Function(i) grid.Columns("ReqID").CellText(i) = CStr(iDocket))
+            Assert.True(Ui.WaitFor(Function() dt.Select("ReqID=" & reqWithin.DocketNo).Length = 1))
+            Dim iShown As Integer = Ui.Shown.Count
+            Ui.Run(Sub()
+                       grid(rowOf(reqAbove.DocketNo), "Tick") = True
+                       grid(rowOf(reqWithin.DocketNo), "Tick") = True
+                       grid.Row = rowOf(reqWithin.DocketNo)
+                       CallPrivate(f, "btnApprove_Click", Nothing, EventArgs.Empty)
+                   End Sub)
+            Assert.True(Ui.WaitFor(Function() Ui.Shown.Count > iShown))
+            Assert.Equal("Oops You Can't Approve this...This is Above Your Limit!!!", Ui.Shown(iShown))
+
+            Ui.Run(Sub()
+                       f.UpdateNewLimit(New ReqLimitData With {.ClientCode = "BPT01", .ClientReqID = 77, .DocketNo = 12345678, .Segment = "O",
+                                        .Status = eStatus.Pending, .RequestedBy = "BR01", .BranchRemarks = "", .HORemarks = "", .GroupID = "G1",
+                                        .ReqLimit = New LimitData With {.FNOOption = 4000}})
+                       f.UpdateApprovalLimit(New UpdateStatusHo With {.DocketNo = 12345678, .status = eStatus.Approved, .ClientCode = "BPT01",
+                                             .Segment = "O", .HORemarks = "ok", .AppLimit = New LimitData With {.FNOOption = 4000}}, 4000)
+                   End Sub)
+            Dim row As Data.DataRow = dt.Select("ReqID=12345678").Single
+            Assert.Equal(0.0F, CSng(row("MornM2MLimit")))
+            Assert.Equal("Approved", row("Status"))
         End Using
     End Sub
 

@@ -286,7 +286,7 @@ Public Class FrmTBGrid
                         myRow("ChequeImage") = "Image"
                     End If
                     ' Segment codes E, C and O decide which requested amount and which morning
-                    ' values the row shows. Options rows use the cash deposit, as equity rows do.
+                    ' values the row shows; each segment uses its own deposit.
                     ' A request with any other code gets no Segment text and empty LimitAmount and
                     ' morning cells.
                     If objRequest.Segment.Trim = "E" Then
@@ -303,7 +303,7 @@ Public Class FrmTBGrid
                         myRow("Segment") = "OPTIONS"
                         myRow("LimitAmount") = objRequest.ReqLimit.FNOOption
                         myRow("MornM2MLimitALL") = g_objLimitReqs.GetMaxFNOOption(objRequest.ClientCode.Trim)
-                        myRow("MornM2MLimit") = CSng(g_objLimitReqs.GetCashDepositAmt(objRequest.ClientCode.Trim).ToString)
+                        myRow("MornM2MLimit") = CSng(g_objLimitReqs.GetOptDepositAmt(objRequest.ClientCode.Trim).ToString)
                     End If
 
                     ' Only the entry under key 0 supplies the ledger and stock columns; other keys
@@ -359,7 +359,7 @@ Public Class FrmTBGrid
     End Sub
 
     ''' <summary>
-    ''' Sends an approval for every ticked row. CanApprove is applied once, to the current row.
+    ''' Sends an approval for every ticked row. CanApprove is applied first to every ticked row.
     ''' </summary>
     Private Sub btnApprove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApprove.Click
 
@@ -370,12 +370,14 @@ Public Class FrmTBGrid
         Dim stUpdate As UpdateStatusHo
         Try
 
-            ' The limit check reads only the current row's LimitAmount and MornM2MLimit. It runs
-            ' once, before the loop, and not again for each ticked row.
-            If Not CanApprove(g_iLimitExposure, Conv2Sng(ctbtest.Columns("LimitAmount").CellText(ctbtest.Row)), Conv2Sng(ctbtest.Columns("MornM2MLimit").CellText(ctbtest.Row))) Then
-                MsgBox("Oops You Can't Approve this...This is Above Your Limit!!!", MsgBoxStyle.Information)
-                Exit Sub
-            End If
+            ' The limit check reads each ticked row's LimitAmount and MornM2MLimit before anything
+            ' is sent, so one row above the limit stops the whole approval.
+            For i As Int32 = 0 To ctbtest.Splits(0).Rows.Count - 1
+                If CBool(ctbtest.Columns("Tick").CellText(i)) AndAlso Not CanApprove(g_iLimitExposure, Conv2Sng(ctbtest.Columns("LimitAmount").CellText(i)), Conv2Sng(ctbtest.Columns("MornM2MLimit").CellText(i))) Then
+                    MsgBox("Oops You Can't Approve this...This is Above Your Limit!!!", MsgBoxStyle.Information)
+                    Exit Sub
+                End If
+            Next
 
             If MsgBox("Are you sure ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Approve Limit Request") = MsgBoxResult.Yes Then
 
@@ -1297,7 +1299,7 @@ Public Class FrmTBGrid
                     myRow("Segment") = "OPTIONS"
                     myRow("LimitAmount") = stLimitReq.ReqLimit.FNOOption
                     myRow("MornM2MLimitALL") = g_objLimitReqs.GetMaxFNOOption(stLimitReq.ClientCode.Trim.ToString)
-                    myRow("MornM2MLimit") = CSng(g_objLimitReqs.GetCashDepositAmt(stLimitReq.ClientCode.Trim).ToString)
+                    myRow("MornM2MLimit") = CSng(g_objLimitReqs.GetOptDepositAmt(stLimitReq.ClientCode.Trim).ToString)
                 End If
                 myRow("MarginValue") = stLimitReq.ReqLimit.MarginValue
                 ' Set unconditionally, unlike the load, which checks IsChqImgAdded first.
@@ -1357,7 +1359,7 @@ Public Class FrmTBGrid
                 Me.Invoke(ApprovalLimit, New Object() {stLimitReq, prevamt})
             Else
                
-                Dim m_reqid As Single = stLimitReq.DocketNo
+                Dim m_reqid As Integer = stLimitReq.DocketNo
                 ' Every row with this docket number is updated. If none is found, this pass
                 ' changes nothing.
                 Dim seltmpRowsReqID() As DataRow = m_dt.Select("ReqID=" & m_reqid)

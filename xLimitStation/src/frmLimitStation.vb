@@ -495,6 +495,8 @@ Partial Public Class frmLimitStation
                 CalculateBPT()
             ElseIf g_ClientType = "JMF" Then
                 CalculateJMF()
+            ElseIf g_ClientType = "SHI" Then
+                CalculateSHI()
             End If
         Catch exp As Exception
             ErrorLog(exp)
@@ -1016,7 +1018,7 @@ Partial Public Class frmLimitStation
             If stReqLimit.Segment.Trim = "O" Then
                 gr("segment") = "Options"
                 gr("ReqAmount") = stReqLimit.ReqLimit.FNOOption
-                gr("AppM2M") = stReqLimit.AppLimit.FNOOption + CLng(g_objLimitReqs.GetCashDepositAmt(stReqLimit.ClientCode))
+                gr("AppM2M") = stReqLimit.AppLimit.FNOOption + CLng(g_objLimitReqs.GetOptDepositAmt(stReqLimit.ClientCode))
             End If
             gr("Status") = stReqLimit.Status.ToString
             gr("ReqID") = stReqLimit.DocketNo
@@ -1083,7 +1085,7 @@ Partial Public Class frmLimitStation
             End If
             If stReqLimit.Segment.Trim = "O" Then
                 gr("segment") = "Options"
-                gr("ReqAmount") = stReqLimit.ReqLimit.FNOOption + CLng(g_objLimitReqs.GetFnoDepositAmt(stReqLimit.ClientCode))
+                gr("ReqAmount") = stReqLimit.ReqLimit.FNOOption + CLng(g_objLimitReqs.GetOptDepositAmt(stReqLimit.ClientCode))
                 gr("AppM2M") = 0
             End If
             gr("Status") = stReqLimit.Status.ToString
@@ -1303,7 +1305,7 @@ Partial Public Class frmLimitStation
 #Region "BPT"
     ''' <summary>
     ''' One handler serves all three buttons. A segment switch raises it for both the old and the
-    ''' new button, so the calculation runs twice. SHI is not recalculated here.
+    ''' new button, so the calculation runs twice.
     ''' </summary>
     Private Sub radEquity_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles radEquity.CheckedChanged, radCommodity.CheckedChanged, radOptions.CheckedChanged
         Try
@@ -1311,6 +1313,8 @@ Partial Public Class frmLimitStation
                 CalculateBPT()
             ElseIf g_ClientType = "JMF" Then
                 CalculateJMF()
+            ElseIf g_ClientType = "SHI" Then
+                CalculateSHI()
             End If
         Catch exp As Exception
             ErrorLog(exp)
@@ -1498,8 +1502,8 @@ Partial Public Class frmLimitStation
     End Sub
 
     ''' <summary>
-    ''' This runs on every keystroke and again on leaving the box. It is the only caller of
-    ''' CalculateSHI, so SHI figures refresh only when the amount changes or loses focus.
+    ''' This runs on every keystroke and again on leaving the box. SHI figures also refresh when
+    ''' the segment or the client changes.
     ''' </summary>
     Private Sub xtbLimitAmount_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles xtbLimitAmount.LostFocus, xtbLimitAmount.TextChanged
         Try

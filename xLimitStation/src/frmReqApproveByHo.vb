@@ -281,10 +281,10 @@ Public Class frmReqApproveByHo
         End Try
     End Sub
     ''' <summary>
-    ''' This handles only radEquity, so it runs when Equity gains or loses the check. The branch
+    ''' This handles all three segment buttons, so it runs whenever the segment changes. The branch
     ''' reads whichever button is checked at that moment.
     ''' </summary>
-    Private Sub radEquity_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles radEquity.CheckedChanged
+    Private Sub radEquity_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles radEquity.CheckedChanged, radCommodity.CheckedChanged, radOptions.CheckedChanged
         Try
             If radEquity.Checked Then
                 m_iMaxlimitAmt = g_objLimitReqs.GetMaxM2MLimitCash(cmbClientCode.Text.Trim())

@@ -285,8 +285,8 @@ Public Class frmViewAllLimit
                 gr.Item("segment") = "Commodity"
                 gr.Item("ReqAmount") = stReqLimit.ReqLimit.M2MlimitFno
                 ' Approved M2M shown includes the deposit, e.g. approved 50000 + FNO deposit 20000
-                ' = 70000. Commodity adds the FNO deposit; Equity and Options add the cash
-                ' deposit.
+                ' = 70000. Commodity adds the FNO deposit, Equity the cash deposit and Options
+                ' the options deposit.
                 gr.Item("AppM2M") = stReqLimit.AppLimit.M2MlimitFno + CType(g_objLimitReqs.GetFnoDepositAmt(stReqLimit.ClientCode), Long)
 
             End If
@@ -299,7 +299,7 @@ Public Class frmViewAllLimit
             If stReqLimit.Segment.Trim = "O" Then
                 gr.Item("segment") = "Options"
                 gr.Item("ReqAmount") = stReqLimit.ReqLimit.FNOOption
-                gr.Item("AppM2M") = stReqLimit.AppLimit.FNOOption + CType(g_objLimitReqs.GetCashDepositAmt(stReqLimit.ClientCode), Long)
+                gr.Item("AppM2M") = stReqLimit.AppLimit.FNOOption + CType(g_objLimitReqs.GetOptDepositAmt(stReqLimit.ClientCode), Long)
 
             End If
             gr.Item("Status") = stReqLimit.Status.ToString()
@@ -383,7 +383,7 @@ Public Class frmViewAllLimit
             gr.Item("LEDGER") = g_objLimitReqs.GetLedger(stReqLimit.ClientCode.ToString)
             gr.Item("Holding") = g_objLimitReqs.GetHolding(stReqLimit.ClientCode.ToString)
             gr.Item("F&OMargin") = stReqLimit.FNOLiVeMargin
-            gr.Item("AppMargin") = stReqLimit.ReqLimit.MarginCash
+            gr.Item("AppMargin") = stReqLimit.AppLimit.MarginCash
             gr.Item("MarginValue") = stReqLimit.ReqLimit.MarginValue
             gr.Item("MarginCash") = stReqLimit.ReqLimit.MarginCash
             gr.AllowEditing = stReqLimit.isChqImageAdded

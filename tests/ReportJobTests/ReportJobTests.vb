@@ -241,11 +241,12 @@ Public Class ReportJobTests
     End Sub
 
     <Fact>
-    Public Sub PeriodsRunFromTheMonthOrTheFixedYearStartAndARangeMayBeOneDay()
+    Public Sub PeriodsRunFromTheMonthOrTheFinancialYearStartAndARangeMayBeOneDay()
         Dim frm As frmSalesMisReport = MisReport("mnuBaseReport_Click", Function() g_ofrmSalesMisReport)
         Dim dt As Func(Of String, Date) = Function(s) CDate(Ui.Get(Function() frm.GetType.GetField(s, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
+        Dim dtYearStart As New Date(If(Now.Month < 4, Now.Year - 1, Now.Year), 4, 1)
         Ui.Run(Sub() Ctl(Of RadioButton)(frm, "RadYtoD").Checked = True)
-        Assert.Equal(New Date(2011, 4, 1), dt("m_dtFrom"))
+        Assert.Equal(dtYearStart, dt("m_dtFrom"))
         Ui.Run(Sub() Ctl(Of RadioButton)(frm, "radMtoD").Checked = True)
         Assert.Equal(New Date(Now.Year, Now.Month, 1), dt("m_dtFrom"))
         Assert.True((Now - dt("m_dtTo")).TotalMinutes < 1)
@@ -253,6 +254,8 @@ Public Class ReportJobTests
         Ui.Run(Sub() SetRange(frm, Today, Today))
         Assert.True(Ui.Get(Function() valid(frm)))
         Ui.Run(Sub() CallPrivate(g_objMDIMain, "mnuEntityWiseRT_Click", Nothing, EventArgs.Empty))
+        Ui.Run(Sub() Ctl(Of RadioButton)(g_ofrmEntityWiseRevenueTracker, "RadYtoD").Checked = True)
+        Assert.Equal(dtYearStart, CDate(Ui.Get(Function() g_ofrmEntityWiseRevenueTracker.GetType.GetField("m_dtFrom", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(g_ofrmEntityWiseRevenueTracker))))
         Ui.Run(Sub() SetRange(g_ofrmEntityWiseRevenueTracker, Today, Today))
         Assert.True(Ui.Get(Function() valid(g_ofrmEntityWiseRevenueTracker)))
         Ui.Run(Sub() SetRange(g_ofrmEntityWiseRevenueTracker, Today, Today.AddDays(-1)))

@@ -142,8 +142,8 @@ Public Class frmEntityWiseRevenueTracker
                 m_Reqtype = eReqType.MonthTODate
             End If
             If RadYtoD.Checked Then
-                ' The year-to-date period always starts on this fixed date and ends now.
-                Dim m_dtFrom As Date = New Date(2011, 4, 1, 0, 0, 0)
+                ' The year-to-date period starts on 1 April of the current financial year and ends now.
+                Dim m_dtFrom As Date = New Date(If(Now.Month < 4, Now.Year - 1, Now.Year), 4, 1, 0, 0, 0)
                 m_Dtto = Now
                 Me.m_dtFrom = m_dtFrom
                 m_Reqtype = eReqType.YearTodate

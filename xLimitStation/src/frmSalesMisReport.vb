@@ -427,8 +427,8 @@ Public Class frmSalesMisReport
             End If
 
             If (RadYtoD.Checked) Then
-                ' The year-to-date start is a fixed date and does not move with the current year.
-                Dim dtfrom As Date = New Date(2011, 4, 1, 0, 0, 0)
+                ' The year-to-date period starts on 1 April of the current financial year.
+                Dim dtfrom As Date = New Date(If(Now.Month < 4, Now.Year - 1, Now.Year), 4, 1, 0, 0, 0)
                 m_dtTo = Now
                 m_dtFrom = dtfrom
                 m_ReqType = eReqType.YearTodate

@@ -175,7 +175,7 @@ Public Class frmAllClientMarginLedger
             symbols(0, 6) = ""
 
             symbols(1, 0) = cEqDeposit
-            symbols(1, 1) = GetType(String)
+            symbols(1, 1) = GetType(Double)
             symbols(1, 2) = 1
             symbols(1, 3) = 125
             symbols(1, 4) = False
@@ -183,7 +183,7 @@ Public Class frmAllClientMarginLedger
             symbols(1, 6) = cAMTFORMAT
 
             symbols(2, 0) = cCommdeposit
-            symbols(2, 1) = GetType(String)
+            symbols(2, 1) = GetType(Double)
             symbols(2, 2) = 2
             symbols(2, 3) = 140
             symbols(2, 4) = False
@@ -192,7 +192,7 @@ Public Class frmAllClientMarginLedger
 
 
             symbols(3, 0) = cEqMargin
-            symbols(3, 1) = GetType(String)
+            symbols(3, 1) = GetType(Double)
             symbols(3, 2) = 3
             symbols(3, 3) = 125
             symbols(3, 4) = False
@@ -200,7 +200,7 @@ Public Class frmAllClientMarginLedger
             symbols(3, 6) = cAMTFORMAT
 
             symbols(4, 0) = cCommMornMargin
-            symbols(4, 1) = GetType(String)
+            symbols(4, 1) = GetType(Double)
             symbols(4, 2) = 4
             symbols(4, 3) = 140
             symbols(4, 4) = False
@@ -208,7 +208,7 @@ Public Class frmAllClientMarginLedger
             symbols(4, 6) = cAMTFORMAT
 
             symbols(5, 0) = cEqLiveMargin
-            symbols(5, 1) = GetType(String)
+            symbols(5, 1) = GetType(Double)
             symbols(5, 2) = 5
             symbols(5, 3) = 125
             symbols(5, 4) = False
@@ -216,7 +216,7 @@ Public Class frmAllClientMarginLedger
             symbols(5, 6) = cAMTFORMAT
 
             symbols(6, 0) = cCommLiveMargin
-            symbols(6, 1) = GetType(String)
+            symbols(6, 1) = GetType(Double)
             symbols(6, 2) = 6
             symbols(6, 3) = 140
             symbols(6, 4) = False

@@ -928,6 +928,8 @@ Public Module mdlResponse
                     End If
                 End If
             End If
+            ' The batch is cleared at its last packet, so the next request starts with an empty list.
+            If tmpHeirarchyData.PktCount = 0 Then arlHeirarchyDatas.Clear()
         Catch ex As Exception
             ErrorLog(ex)
         End Try
